@@ -1,0 +1,64 @@
+Partial Class FrmMain
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents BtnCheck As Button
+    Private WithEvents TxtPhoneNumber As TextBox
+    Private WithEvents label10 As Label
+    Private WithEvents TxtIdentityNumber As TextBox
+    Private WithEvents label6 As Label
+    Private WithEvents TxtUserName As TextBox
+    Private WithEvents groupBox1 As GroupBox
+    Private WithEvents LblCommStaues As Label
+    Private WithEvents label1 As Label
+    Private WithEvents groupBox2 As GroupBox
+    Private WithEvents LblLoginTerminalAmount As Label
+    Private WithEvents label13 As Label
+    Private WithEvents LblLoginAreaName As Label
+    Private WithEvents LblLoginUserName As Label
+    Private WithEvents label7 As Label
+    Private WithEvents label9 As Label
+    Private WithEvents groupBox3 As GroupBox
+    Private WithEvents BtnAddNewUserCard As Button
+    Private WithEvents btnCardOperate As Button
+    Private WithEvents BtnAddUser As Button
+
+    Private WithEvents groupBox4 As GroupBox
+    Private WithEvents label5 As Label
+    Private WithEvents BtnCreatSettingCard As Button
+    Friend WithEvents LblUserCardOperateResult As Label
+    Friend WithEvents TimerCardReaderConnection As Timer
+    Private WithEvents BtnAllTerminal As Button
+    Private WithEvents BtnAllWaterUser As Button
+    Friend WithEvents ContextMenuStripUserList As ContextMenuStrip
+    Friend WithEvents 修改ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 注销用户ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ContextMenuStripCard As ContextMenuStrip
+    Friend WithEvents 挂失卡片ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 取消挂失ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 注销卡片ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 查看卡片ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents TimerListUpdate As Timer
+    Friend WithEvents ContextMenuStripCheck As ContextMenuStrip
+    Friend WithEvents ToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As ToolStripMenuItem
+    Friend WithEvents 补卡ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents BtnClearSetCard As Button
+    Friend WithEvents BtnClearUserCard As Button
+    Private WithEvents LblMethod As Label
+    Private WithEvents Label35 As Label
+    Friend WithEvents ContextMenuStripRechargeRecard As ContextMenuStrip
+    Friend WithEvents 退出ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ContextMenuStripUsedRecard As ContextMenuStrip
+    Friend WithEvents 退出ToolStripMenuItem4 As ToolStripMenuItem
+    Friend WithEvents Button1 As Button
+    Friend WithEvents TabCardUsedRecard As TabPage
+    Friend WithEvents TabCardRechargeRecard As TabPage
+    Private WithEvents DGVCardRechargeRecard As DataGridView
+    Friend WithEvents TabCheck As TabPage
+    Private WithEvents DgvCheck As DataGridView
+    Friend WithEvents DataGridViewTextBoxColumn9 As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn10 As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn11 As DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn12 As DataGridViewTextBoxColumn
+End Class
