@@ -17,11 +17,12 @@ Module ModDefinition
     Public SetCard As SetCardInfo                               '设置卡信息
     Public BuKa As BuKaInfo
     '全局变量定义
-    Public ServerIp As String = "http://server.example"
+    '设置 IC_SERVER_IP / IC_SERVER_PORT（环境变量）时取代下面的地址
+    Public ServerIp As String = If(Environment.GetEnvironmentVariable("IC_SERVER_IP"), "http://server.example")
     ''' <summary>
     ''' This is kept as text because it is only concatenated into the URL.
     ''' </summary>
-    Public ServerPort As String = "81"                       '端口号
+    Public ServerPort As String = If(Environment.GetEnvironmentVariable("IC_SERVER_PORT"), "81")                       '端口号
     ''' <summary>
     ''' These are plain shared flags. Every form sees and changes the same value.
     ''' </summary>

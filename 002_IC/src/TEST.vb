@@ -2,7 +2,7 @@ Public Class TEST
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' Unlike the read button below, this returns silently when the reader is absent, so the
         ' operator gets no message.
-        If CpuComm.GetConnectionWithCardReader() = False Then Exit Sub '检测读卡器连接
+        If M1Comm.GetConnectionWithCardReader() = False Then Exit Sub '检测读卡器连接
         '参数初始化
         Dim s As String, strtext As String
         '读卡器连接第二消息
@@ -20,7 +20,7 @@ Public Class TEST
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        If CpuComm.GetConnectionWithCardReader() = False Then Exit Sub '检测读卡器连接
+        If M1Comm.GetConnectionWithCardReader() = False Then Exit Sub '检测读卡器连接
         '参数初始化
         Dim s As String, strtext As String
         '读卡器连接第二消息
@@ -32,7 +32,7 @@ Public Class TEST
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        If CpuComm.GetConnectionWithCardReader() = False Then Exit Sub '检测读卡器连接
+        If M1Comm.GetConnectionWithCardReader() = False Then Exit Sub '检测读卡器连接
         '参数初始化
         Dim s As String, strtext As String
         '读卡器连接第二消息
@@ -45,7 +45,7 @@ Public Class TEST
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
-        If CpuComm.GetConnectionWithCardReader() = False Then Exit Sub '检测读卡器连接
+        If M1Comm.GetConnectionWithCardReader() = False Then Exit Sub '检测读卡器连接
         '参数初始化
         Dim s As String, strtext As String
         '读卡器连接第二消息
@@ -70,16 +70,16 @@ Public Class TEST
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles btn.Click
         Dim s As Boolean
-        s = CpuComm.GetConnectionWithCardReader()
+        s = M1Comm.GetConnectionWithCardReader()
 
         If s = False Then
             MessageBox.Show("读卡器未连接！")
             Exit Sub
         End If
-        ' Reading uses CpuComm, while the write buttons read the number and write through M1Comm.
-        number.Text = CpuComm.GetICCardNumber()
-        ext.Text = CpuComm.ExtAuthen()
-        txt.Text = CpuComm.ReadUserCardInfo(CardBegin, 62)
+        ' Reading goes through M1Comm, as the write buttons do; the external authentication through CpuComm.CardRead.
+        number.Text = M1Comm.GetICCardNumber()
+        ext.Text = CpuComm.CardRead.ExtAuthen(g_hDevice, "FFFFFFFFFFFFFFFF", "0")
+        txt.Text = M1Comm.ReadUserCardInfo(CardBegin, 62)
 
     End Sub
 End Class
