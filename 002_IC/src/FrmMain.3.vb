@@ -151,7 +151,7 @@ Partial Public Class FrmMain
         Dim ICCardKey As String = M1Comm.ReadKey("FFFFFFFFFFFF")  '读取加密码
         '将密码修改为自己写入的密码
         If ICCardKey <> "" Then
-            If M1Comm.WriteNewKey("FFFFFFFFFFFF", "<CARD_KEY>", ICCardKey) = True Then
+            If M1Comm.WriteNewKey("FFFFFFFFFFFF", "010F0A050409", ICCardKey) = True Then
 
             Else
                 MessageBox.Show("卡片密码修改失败！")
@@ -159,7 +159,7 @@ Partial Public Class FrmMain
             End If
         Else
             M1Comm.GetICCardNumber()
-            ICCardKey = M1Comm.ReadKey("<CARD_KEY>")  '读取加密码
+            ICCardKey = M1Comm.ReadKey("010F0A050409")  '读取加密码
             If ICCardKey = "" Then
                 MessageBox.Show("卡片密码不正确，请咨询厂家！")
             End If

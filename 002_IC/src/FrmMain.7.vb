@@ -286,7 +286,7 @@ Partial Public Class FrmMain
                 Dim paraentData As String = json.SelectToken("data").ToString()
                 Debug.Print("异常卡片报警记录：" & paraentData.ToString)
                 Dim list As JArray = HttpComm.GetList(paraentData)
-                If AlarmRecardAddValue(DGVCardRechargeRecard, list) Then
+                If AlarmRecardAddValue(DGVAlarmRechard, list) Then
 
                 Else
                     Return

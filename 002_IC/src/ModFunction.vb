@@ -713,17 +713,17 @@ Module ModFunction
     End Function
 
     ''' <summary>
-    ''' Checks characters 33 to 36. "1111" returns the 8 characters from position 37; "AAAA", any
-    ''' other flag, or empty input returns "".
+    ''' Checks the Status slot, characters 65 to 68. "1111" returns the Well slot, the 8 characters
+    ''' from position 69; "AAAA", any other flag, or empty input returns "".
     ''' </summary>
     Public Function IsUsed(ByVal info As String) As String
         Dim mbh As String = ""
         If info = "" Then Return ""
 
-        If Mid(info, 33, 4) = "1111" Then
-            mbh = Mid(info, 37, 8)
+        If Mid(info, 65, 4) = "1111" Then
+            mbh = Mid(info, 69, 8)
 
-        ElseIf Mid(info, 33, 4) = "AAAA" Then
+        ElseIf Mid(info, 65, 4) = "AAAA" Then
             mbh = ""
         End If
         Return mbh
