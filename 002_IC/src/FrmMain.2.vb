@@ -15,7 +15,7 @@ Partial Public Class FrmMain
     ''' so every page starts hidden and each menu button later reattaches exactly one page to
     ''' TabAll.
     ''' </summary>
-    Private Sub FrmMain_Load(sender As Object, e As EventArgs)
+    Private Sub FrmMain_Load(sender As Object, e As EventArgs) Handles Me.Load
         TabAddNewUser.Parent = Nothing              '添加新用户
         TabUserCardOperate.Parent = Nothing         '用户卡管理
         TabAllCardList.Parent = Nothing             '已制卡列表信息

@@ -82,11 +82,11 @@ Partial Public Class FrmMain
     ''' <summary>
     ''' Application.Exit closes every open form and ends the message loop, not just this window.
     ''' </summary>
-    Private Sub FrmMain_Closed(sender As Object, e As EventArgs)
+    Private Sub FrmMain_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         Application.Exit()
     End Sub
 
-    Private Sub 重新登录ToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub 重新登录ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 重新登录ToolStripMenuItem.Click
         ' Application.Restart starts a new instance of the program and shuts this one down, so the
         ' user goes through login again.
         Application.Restart()
