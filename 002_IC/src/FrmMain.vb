@@ -54,6 +54,18 @@ Partial Public Class FrmMain
     ''' </summary>
     Friend WithEvents OFDCheck As OpenFileDialog
 
+    ''' <summary>
+    ''' Under Mono a page that stays selected while an earlier page is detached from TabAll is left
+    ''' hidden; selecting it again shows it.
+    ''' </summary>
+    Private Sub TabAll_ControlRemoved(sender As Object, e As ControlEventArgs) Handles TabAll.ControlRemoved
+        Dim i = TabAll.SelectedIndex
+        If i >= 0 And i < TabAll.TabCount Then
+            TabAll.SelectedIndex = -1
+            TabAll.SelectedIndex = i
+        End If
+    End Sub
+
 #Region "变量定义"
     ''' <summary>
     ''' A Boolean field starts as False when the form is created, so any check made before it is
