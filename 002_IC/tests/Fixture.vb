@@ -66,6 +66,10 @@ Public Module Ui
         Return CType(owner.GetType().GetProperty(name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), T)
     End Function
 
+    Public Function Read(owner As Object, name As String) As String
+        Return Ctl(Of Control)(owner, name).Text
+    End Function
+
     Public Sub Type(owner As Object, name As String, text As String)
         Ctl(Of Control)(owner, name).Text = text
     End Sub
