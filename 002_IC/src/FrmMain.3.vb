@@ -386,6 +386,8 @@ Partial Public Class FrmMain
             LblUserCardResult.Text = "读取卡片信息成功！"
             BtnBuKa.Visible = True
             BtnBuKa.Enabled = True
+            LblMbh.Visible = True
+            TxtMbh.Visible = True
         End If
 
 

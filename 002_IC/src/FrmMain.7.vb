@@ -395,6 +395,7 @@ Partial Public Class FrmMain
                     ' reissue. "No" leaves the balance taken from the platform in place.
                     TxtUserCardOverage.Text = [single](11).ToString
                     BtnBuKa.Visible = True
+                    BtnBuKa.Enabled = True
                     LblMbh.Visible = True
                     TxtMbh.Visible = True
                     LblLuJing.Visible = False
@@ -414,6 +415,7 @@ Partial Public Class FrmMain
                     TabAlarmRechard.Parent = Nothing
                 Case Is = MsgBoxResult.No
                     BtnBuKa.Visible = True
+                    BtnBuKa.Enabled = True
                     LblMbh.Visible = True
                     TxtMbh.Visible = True
                     LblLuJing.Visible = False

@@ -38,7 +38,7 @@ Module ModDefinition
     '用户卡内容开始扇区
     Public Const CardBegin As Integer = 48
     ''' <summary>
-    ''' TEST passes 62 with CardBegin, the value of SetCardFinal rather than this one. Changing
+    ''' TEST reads with 62 and CardBegin, the value of SetCardFinal rather than this one. Changing
     ''' either constant does not change those literal calls.
     ''' </summary>
     Public Const UserCardFinal As Integer = 63

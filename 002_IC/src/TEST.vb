@@ -13,10 +13,9 @@ Public Class TEST
         ' DecToHex. The fixed prefix differs from Button2 and Button3 only in the 01/02/03 field,
         ' which matches the water, electricity and dual button labels.
         strtext = "053455AA01000100D007715A8B022F00AAAA0000" & DecToHex(TxtWell.Text, 8, 1) & "E307000000000000" & DecToHex(MONEY.Text, 8, 100) & "00000000000000000000000000000000000000000000000000000000"
-        ' The data is written starting at CardBegin (48), and 62 is passed alongside it, the same
-        ' value as SetCardFinal. Button5 reads back with the same pair, so the two must stay
-        ' equal.
-        M1Comm.WriteToUserCardInfo(strtext, CardBegin, 62)
+        ' The 128 characters fill the four blocks from CardBegin (48) to 61. Button5 reads back
+        ' from CardBegin to 62.
+        M1Comm.WriteToUserCardInfo(strtext, CardBegin, 61)
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
@@ -28,7 +27,7 @@ Public Class TEST
         s = M1Comm.GetICCardNumber()
         Delay(500)
         strtext = "053455AA01000200D007715A8B022F00AAAA0000" & DecToHex(TxtWell.Text, 8, 1) & "E307000000000000" & DecToHex(MONEY.Text, 8, 100) & "00000000000000000000000000000000000000000000000000000000"
-        M1Comm.WriteToUserCardInfo(strtext, CardBegin, 62)
+        M1Comm.WriteToUserCardInfo(strtext, CardBegin, 61)
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
@@ -40,7 +39,7 @@ Public Class TEST
         s = M1Comm.GetICCardNumber()
         Delay(500)
         strtext = "053455AA01000300D007715A8B022F00AAAA0000" & DecToHex(TxtWell.Text, 8, 1) & "E307000000000000" & DecToHex(MONEY.Text, 8, 100) & "00000000000000000000000000000000000000000000000000000000"
-        M1Comm.WriteToUserCardInfo(strtext, CardBegin, 62)
+        M1Comm.WriteToUserCardInfo(strtext, CardBegin, 61)
 
     End Sub
 
@@ -55,7 +54,7 @@ Public Class TEST
         ' The prefix differs from the other three buttons in more than the type field. No amount
         ' is written: the tail after the well number is fixed.
         strtext = "053455AA0200010050C3715A8B022F00AAAA0000" & DecToHex(TxtWell.Text, 8, 1) & "E3070000000000000000000000000000000000000000000000000000000000000000000000000000"
-        M1Comm.WriteToUserCardInfo(strtext, CardBegin, 62)
+        M1Comm.WriteToUserCardInfo(strtext, CardBegin, 61)
     End Sub
 
     Private Sub TEST_Load(sender As Object, e As EventArgs) Handles Me.Load

@@ -30,6 +30,7 @@ Partial Public Class FrmMain
                     TxtUserCardUsedTime.Text = DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(6).Value.ToString
                     TxtUserCardLand.Text = DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(10).Value.ToString
                     BtnBuKa.Visible = True
+                    BtnBuKa.Enabled = True
                     LblMbh.Visible = True
                     TxtMbh.Visible = True
 
@@ -164,6 +165,7 @@ Partial Public Class FrmMain
                     TxtUserCardUsedTime.Text = DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(6).Value.ToString
                     TxtUserCardLand.Text = DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(10).Value.ToString
                     BtnBuKa.Visible = True
+                    BtnBuKa.Enabled = True
                     LblMbh.Visible = True
                     TxtMbh.Visible = True
 

@@ -35,7 +35,7 @@ Public Class ProcessTests
             Assert.IsNotNull(main)
             X($"mousemove --window {main} 40 15 click 1")
             Assert.IsTrue(p.WaitForExit(20000))
-            Assert.IsNotNull(NewWindow("^Form1$", before.Concat({login}).ToArray()))
+            Assert.IsNotNull(NewWindow("^Form1$", before))
         Finally
             Process.Start("pkill", $"-f ""{exe}""").WaitForExit()
         End Try
