@@ -7,13 +7,9 @@ Public Class CardTests
 
     Private Shared HolderName As String
 
-    Private Shared Function Post(api As String, query As String) As JToken
-        Return JObject.Parse(HttpComm.HttpPost("/api/" & api, "?" & query))("data")
-    End Function
-
     ' The card numbered number as the server has it.
     Private Shared Function ServerCard(number As String) As JToken
-        Return Post("icCard/list", "areaId=5&icMBh=" & number).Last
+        Return Api("icCard/list", "areaId=5&icMBh=" & number)("data").Last
     End Function
 
     ' The main window once the reader is connected and 用户开卡 enabled, with a water user to hold
@@ -22,7 +18,7 @@ Public Class CardTests
         Dim f = Main()
         If HolderName Is Nothing Then
             HolderName = "持卡" & Unique()
-            Post("icPerson/add", $"areaId=5&icuName={HolderName}&icuCordId=3701021990{Unique()}")
+            Api("icPerson/add", $"areaId=5&icuName={HolderName}&icuCordId=3701021990{Unique()}")
             Click(f, "BtnAllWaterUser")
             Click(f, "BtnAllTerminal")
         End If
@@ -73,7 +69,7 @@ Public Class CardTests
         Assert.AreEqual({id, "1", "100002", "0"}, {c("icBh"), c("icType"), c("devBh"), c("icStatus")}.Select(Function(x) x.ToString()))
         ' The card is no longer blank: a second opening is refused and nothing is registered.
         Assert.AreEqual({"非空白卡片,不能操作！"}, Open(Unique(), , False))
-        Assert.AreEqual(1, Post("icCard/list", "areaId=5&icPersonId=" & c("icPerson")("id").ToString).Count(Function(x) x("icBh").ToString = id))
+        Assert.AreEqual(1, Api("icCard/list", "areaId=5&icPersonId=" & c("icPerson")("id").ToString)("data").Count(Function(x) x("icBh").ToString = id))
     End Sub
 
     <Test>
@@ -188,7 +184,7 @@ Public Class CardTests
         Dim old = Unique(), n = Unique()
         Open(old)
         Dim oldUid = Uid()
-        Post("icCard/updateInfo", $"icBh={oldUid}&icBalance=15&icSpw=4")
+        Api("icCard/updateInfo", $"icBh={oldUid}&icBalance=15&icSpw=4")
         ReadCard() ' the operator has been on 用户卡管理 before
         Reissue(old, DialogResult.Yes, DialogResult.No)
         File.WriteAllBytes(Fixture.CardFile, {})
@@ -206,7 +202,7 @@ Public Class CardTests
         Dim old = Unique(), n = Unique()
         Open(old)
         Dim oldUid = Uid()
-        Post("icCard/editStatus", $"icBh={oldUid}&icStatus=2")
+        Api("icCard/editStatus", $"icBh={oldUid}&icStatus=2")
         File.WriteAllBytes(Fixture.CardFile, {})
         Assert.Contains("结算卡开卡成功，请带着结算卡前往终端读取未结算数据，数据取回后进入用户卡操作界面进行补卡！", Reissue(old, DialogResult.Yes, DialogResult.Yes))
         Assert.AreEqual("0400", Block(48).Substring(8, 4))
@@ -255,13 +251,20 @@ Public Class CardTests
         End Try
     End Function
 
-    <Test>
-    Public Sub TerminalLogSearchFindsTheCardsLastRecord()
+    ' A card opened and read, then 补卡 with its final data to be checked (J23): the UID the log
+    ' search looks for.
+    Private Shared Function CardToCheck() As String
         Dim n = Unique()
         Open(n)
         Dim id = Uid()
         ReadCard()
         Reissue(n, DialogResult.Yes, DialogResult.Yes)
+        Return id
+    End Function
+
+    <Test>
+    Public Sub TerminalLogSearchFindsTheCardsLastRecord()
+        Dim id = CardToCheck()
         Dim log = {LogLine(id, "2024-05-01 08:00", "12.5"), LogLine("00000000", "2024-05-03 08:00", "1"),
                    LogLine(id, "2024-05-02 09:00", "7.25"), ""}
         Search(String.Join(vbCrLf, log), DialogResult.Yes)
@@ -272,11 +275,7 @@ Public Class CardTests
 
     <Test>
     Public Sub TerminalLogSearchWantsCRLFLinesOfTheCard()
-        Dim n = Unique()
-        Open(n)
-        Dim id = Uid()
-        ReadCard()
-        Reissue(n, DialogResult.Yes, DialogResult.Yes)
+        Dim id = CardToCheck()
         Dim missing = {"未查找到数据记录，请重新选择文件进行记录查找！"}
         Assert.AreEqual(missing, Search(LogLine("00000000", "2024-05-01 08:00", "1") & vbCrLf))
         Assert.AreEqual(missing, Search(LogLine(id, "2024-05-01 08:00", "1") & vbLf & LogLine(id, "2024-05-02 08:00", "2") & vbLf))

@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports Newtonsoft.Json.Linq
 
 ' Starts the backend stand-in on a free local port, points the program at it and the reader
 ' stand-in at a card file of its own; answers the message boxes the program shows.
@@ -59,6 +60,11 @@ Public Module Ui
             Threading.Thread.Sleep(10)
         Loop While Environment.TickCount - t < ms
         Return False
+    End Function
+
+    ' The backend's answer to a call, for setup and for checking what the server now holds.
+    Public Function Api(path As String, query As String) As JObject
+        Return JObject.Parse(HttpComm.HttpPost("/api/" & path, "?" & query))
     End Function
 
     ' A control by its field name, Private ones included.

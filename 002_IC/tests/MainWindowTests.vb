@@ -4,13 +4,6 @@ Imports Newtonsoft.Json.Linq
 Public Class MainWindowTests
     Private Shared n As Integer
 
-    ' The backend's answer to a call, for setup and for checking what the server now holds.
-    Public Shared Function Api(path As String, query As String) As JObject
-        Using c As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
-            Return JObject.Parse(c.UploadString($"http://127.0.0.1:{Environment.GetEnvironmentVariable("IC_SERVER_PORT")}/charts/api/{path}?{query}", ""))
-        End Using
-    End Function
-
     Private Shared Function Person(idNumber As String) As JToken
         Return Api("icPerson/list", "areaId=5&icuCordId=" & idNumber)("data")(0)
     End Function
