@@ -378,8 +378,7 @@ namespace CpuComm
             }
 
             byte[] send = ToDigitsBytes(info);
-            len = (byte)(info.Length);
-            len = (byte)(len / 2);
+            len = (byte)(info.Length / 2);
             status = TyA_CosCommand(g_hDevice, send, len, rlen, ref len1);
             if (status != 0)
             {

@@ -51,6 +51,8 @@ public class CpuCardTests
     {
         StringAssert.IsMatch("^[0-9A-F]{16}9000$", CardRead.SendCommand(reader, "0084000008"));
         Assert.AreEqual("6D00", CardRead.SendCommand(reader, "00A4040000"));
+        // a command over 127 bytes goes out whole
+        Assert.AreEqual("6D00", CardRead.SendCommand(reader, "00A40400" + new string('0', 252)));
         Assert.AreEqual("", CardRead.SendCommand(IntPtr.Zero, "0084000008"));
         File.Delete(card);
         Assert.AreEqual("", CardRead.SendCommand(reader, "0084000008"));

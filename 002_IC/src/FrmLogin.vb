@@ -16,7 +16,7 @@ Public Class FrmLogin
             ModDefinition.Login.Password = TxtLoginPassword.Text
             '信息处理开始
             Dim MainInfo As New StringBuilder
-            MainInfo.Append("?userName=" & TxtLoginName.Text)
+            MainInfo.Append("?userName=" & Uri.EscapeDataString(TxtLoginName.Text))
             MainInfo.Append("&passWord=" & ModFunction.MD5(TxtLoginPassword.Text))
             Dim rtnstr = HttpComm.HttpPost("/api/user/login", MainInfo.ToString)
             If rtnstr = "" Then
@@ -102,7 +102,7 @@ Public Class FrmLogin
                 Exit Sub
             End If
         Catch ex As Exception
-
+            MessageBox.Show("用户登录：" & ex.Message)
         End Try
     End Sub
 

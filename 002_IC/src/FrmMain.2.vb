@@ -107,12 +107,12 @@ Partial Public Class FrmMain
             End If
         End If
         ' The fields are sent as a query-style string starting with "?", in the order and with the
-        ' parameter names the /api/icPerson/add endpoint reads.
+        ' parameter names the /api/icPerson/add endpoint reads; name and address URL-encoded.
         Dim Str As StringBuilder = New StringBuilder()
-        Str.Append("?icuName=" & TxtWaterUserName.Text)
+        Str.Append("?icuName=" & Uri.EscapeDataString(TxtWaterUserName.Text))
         Str.Append("&icuCordId=" & TxtWaterUserIdentityNumber.Text)
         Str.Append("&icuTel=" & TxtWaterUserPhoneNumber.Text)
-        Str.Append("&icuAdress=" & TxtWaterUserAddress.Text)
+        Str.Append("&icuAdress=" & Uri.EscapeDataString(TxtWaterUserAddress.Text))
         Str.Append("&dicId=" & Login.dicid)
         Str.Append("&icuNum=" & TxtWaterUserLandAmount.Text)
         Str.Append("&userid=" & Login.id)

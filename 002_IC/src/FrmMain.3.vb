@@ -26,7 +26,7 @@ Partial Public Class FrmMain
             str_ic.Append("?areaId=" & Login.village)
             str_ic.Append("&userid=" & Login.id)
             If TxtUserName.Text <> "" Then
-                str_ic.Append("&icuName=" & TxtUserName.Text)
+                str_ic.Append("&icuName=" & Uri.EscapeDataString(TxtUserName.Text))
             Else
                 str_ic.Append("&icuName=")
             End If
@@ -151,7 +151,7 @@ Partial Public Class FrmMain
         Dim ICCardKey As String = M1Comm.ReadKey("FFFFFFFFFFFF")  '读取加密码
         '将密码修改为自己写入的密码
         If ICCardKey <> "" Then
-            If M1Comm.WriteNewKey("FFFFFFFFFFFF", "010F0A050409", ICCardKey) = True Then
+            If M1Comm.WriteNewKey("FFFFFFFFFFFF", SecretKey, ICCardKey) = True Then
 
             Else
                 MessageBox.Show("卡片密码修改失败！")
@@ -159,7 +159,7 @@ Partial Public Class FrmMain
             End If
         Else
             M1Comm.GetICCardNumber()
-            ICCardKey = M1Comm.ReadKey("010F0A050409")  '读取加密码
+            ICCardKey = M1Comm.ReadKey(SecretKey)  '读取加密码
             If ICCardKey = "" Then
                 MessageBox.Show("卡片密码不正确，请咨询厂家！")
             End If
@@ -273,11 +273,13 @@ Partial Public Class FrmMain
         End If
         '执行充值操作
         LblUserCardResult.Text = "正在充值，请不要移动卡片，请稍后。。。"
-        UserCard.Overage = ModFunction.DecToHex((ModFunction.HexToDec(UserCard.Overage, 10 ^ 2) + TxtUserCardRecharge.Text), 8, 10 ^ 2)
+        '新余额先记在副本中，写卡成功后才成为卡片信息，失败后重新充值不会重复加款
+        Dim recharged As ModDefinition.UserCardInfo = UserCard
+        recharged.Overage = ModFunction.DecToHex((ModFunction.HexToDec(UserCard.Overage, 10 ^ 2) + TxtUserCardRecharge.Text), 8, 10 ^ 2)
 
         Dim str_ic As New StringBuilder
         str_ic.Append("?icBh=" & TxtUserCardNumber.Text)
-        str_ic.Append("&icBalance=" & ModFunction.HexToDec(UserCard.Overage, 10 ^ 2).ToString)
+        str_ic.Append("&icBalance=" & ModFunction.HexToDec(recharged.Overage, 10 ^ 2).ToString)
         str_ic.Append("&userid=" & Login.id)
 
         Dim bg As String = HttpComm.HttpPost("/api/icCard/update", str_ic.ToString)
@@ -290,7 +292,8 @@ Partial Public Class FrmMain
         If jsonObj.SelectToken("result_code").ToString = "0" Then
 
             Dim Isok As Boolean = False
-            If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), 48, 62) = True Then
+            If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(recharged), 48, 62) = True Then
+                UserCard = recharged
                 GBRecharge.Visible = False
                 BtnCardRecharge.Enabled = True
                 TxtUserCardRecharge.Text = ""
@@ -416,6 +419,13 @@ Partial Public Class FrmMain
         StrIc.Append("&userid=" & Login.id)
         Dim bg As String = HttpComm.HttpPost("/api/icCard/editStatus", StrIc.ToString)
         Debug.Print("注销卡片：" & bg)
+        If bg = "" Then
+            MessageBox.Show("卡片注销：未能连接服务器，请联系管理员！")
+            If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), 48, 62) = True Then
+                LblUserCardResult.Text = "注销失败！请重新注销卡片！"
+            End If
+            Exit Sub
+        End If
 
         Dim jsonObj As JObject = JObject.Parse(bg)
         If jsonObj.SelectToken("result_code").ToString = "0" Then

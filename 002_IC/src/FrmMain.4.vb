@@ -14,7 +14,7 @@ Partial Public Class FrmMain
         LblSettingCardOperateResult.Text = "正在开卡，不要移动卡片，请稍后。。。"
 
         Dim userString As New StringBuilder
-        userString.Append("?userName=" + LblLoginUserName.Text)
+        userString.Append("?userName=" + Uri.EscapeDataString(LblLoginUserName.Text))
         userString.Append("&passWord=" + MD5(Login.Password))
         Dim returnString = HttpPost("/api/user/login", userString.ToString())
         If returnString = "" Then
@@ -92,9 +92,16 @@ Partial Public Class FrmMain
                 ModDefinition.Login.edj4 = "0"
                 MessageBox.Show("设置卡开卡：该村庄未设置阶梯电价！")
             End If
+        Else
+            MessageBox.Show("设置卡开卡：" & returnJson.SelectToken("msg").ToString)
+            Return
         End If
 
 
+        If Not IsNumeric(TxtLineLength.Text) Or Not IsNumeric(TxtDanWeiXiShu.Text) Then
+            MessageBox.Show("线路长度或单位系数不正确，请重新输入！")
+            Return
+        End If
         SetCardInitilize()
         ModDefinition.SetCard.Pump = DecToHex((Val(CmbPump.Text) * 2.ToString), 4, 100)
         ModDefinition.SetCard.Time = DecToHex(CmbTime.Text, 4, 100)
@@ -112,7 +119,7 @@ Partial Public Class FrmMain
         V_cardNumber = M1Comm.GetICCardNumber    '获取卡号
         Dim V_key As String = M1Comm.ReadKey("FFFFFFFFFFFF")
         If V_key <> "" Then
-            If M1Comm.WriteNewKey("FFFFFFFFFFFF", "010F0A050409", V_key) = True Then
+            If M1Comm.WriteNewKey("FFFFFFFFFFFF", SecretKey, V_key) = True Then
                 '写入密码成功
             Else
                 MessageBox.Show("卡片密码修改失败！")
@@ -122,7 +129,7 @@ Partial Public Class FrmMain
         Else
             '再次获取卡号
             M1Comm.GetICCardNumber()
-            V_key = M1Comm.ReadKey("010F0A050409")
+            V_key = M1Comm.ReadKey(SecretKey)
             If V_key = "" Then
                 MessageBox.Show("卡片密码不正确，请咨询厂家！")
             End If
@@ -213,6 +220,10 @@ Partial Public Class FrmMain
         ModDefinition.SetCard.VolLower = DecToHex(TxtVolLower.Text, 4, 100)
         ModDefinition.SetCard.DianYaUpper = DecToHex(TxtVolUpper.Text, 4, 100)
         '计算电表系数
+        If Not IsNumeric(TxtLineLength.Text) Or Not IsNumeric(TxtDanWeiXiShu.Text) Then
+            MessageBox.Show("线路长度或单位系数不正确，请重新输入！")
+            Return
+        End If
         ModDefinition.SetCard.DianBiaoXiShu = DecToHex((Math.Round(CDbl(TxtLineLength.Text) * CDbl(TxtDanWeiXiShu.Text) * 0.00001 + 1, 3)).ToString(), 4, 1000)
 
         Dim V_WriteNewCard As Boolean = False  '写卡是否成功 默认不成功
@@ -241,7 +252,7 @@ Partial Public Class FrmMain
             IsConnection = M1Comm.GetConnectionWithCardReader()
             LblCommStaues.Text = "读卡器未连接！"
 
-            If ModDefinition.IsUserList = True And ModDefinition.IsTerminalList = True Then
+            If IsConnection = True And ModDefinition.IsUserList = True And ModDefinition.IsTerminalList = True Then
                 BtnAddNewUserCard.Enabled = True
                 btnCardOperate.Enabled = True
             End If
@@ -452,10 +463,10 @@ Partial Public Class FrmMain
         LblAddUserOperateResult.Text = "正在修改用户信息，请稍后。。。"
         '形成http post请求
         Dim userString As New StringBuilder
-        userString.Append("?icuName=" + TxtWaterUserName.Text)
+        userString.Append("?icuName=" + Uri.EscapeDataString(TxtWaterUserName.Text))
         userString.Append("&icuCordId=" + TxtWaterUserIdentityNumber.Text)
         userString.Append("&icuTel=" + TxtWaterUserPhoneNumber.Text)
-        userString.Append("&icuAdress=" + TxtWaterUserAddress.Text)
+        userString.Append("&icuAdress=" + Uri.EscapeDataString(TxtWaterUserAddress.Text))
         userString.Append("&icuNum=" + TxtWaterUserLandAmount.Text)
         userString.Append("&id=" + TxtUserID.Text)
         userString.Append("&userid=" + ModDefinition.Login.id)

@@ -15,7 +15,7 @@ Partial Public Class FrmMain
         inputUserParams.Append("&icuTel=")
         Dim ResultUser As String = HttpPost("/api/icPerson/list", inputUserParams.ToString)
         ' An empty string from HttpPost is taken to mean no connection. This dialog also appears
-        ' on timer refreshes.
+        ' on timer refreshes, one at a time.
         If ResultUser = "" Then
             MessageBox.Show("获取用户列表：未能连接服务器，请联系管理员！")
             Exit Sub
@@ -72,11 +72,14 @@ Partial Public Class FrmMain
 #Region "计时器"
     ''' <summary>
     ''' Both lists refresh on every tick. Exit Sub in one fetch only leaves that fetch, so a failed
-    ''' user list still lets the terminal list load.
+    ''' user list still lets the terminal list load. The timer waits while a fetch's message is
+    ''' open.
     ''' </summary>
     Private Sub TimerListUpdate_Tick(sender As Object, e As EventArgs) Handles TimerListUpdate.Tick
+        TimerListUpdate.Stop()
         GetUserList()
         GetTerminalList()
+        TimerListUpdate.Start()
     End Sub
 
     ''' <summary>
@@ -212,13 +215,12 @@ Partial Public Class FrmMain
                 MessageBox.Show("用户卡片列表右键注销卡片按钮:未能连接服务器，请联系管理员！")
                 Exit Sub
             End If
-            ' CardDel runs before the status response below is parsed, so the balance reset is
-            ' sent whatever result_code the status change returned. It sets only icBalance to 0;
+            ' CardDel runs only once the status change succeeded. It sets only icBalance to 0;
             ' the usage fields on the server keep their values, unlike CardInfoEmpty.
-            CardDel(DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(11).Value.ToString)
             Debug.Print("注销卡片：" & Result)
             Dim ResultJob As JObject = JObject.Parse(Result)
             If ResultJob.SelectToken("result_code").ToString = "0" Then
+                CardDel(DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(11).Value.ToString)
                 MessageBox.Show("卡片注销成功！")
             Else
                 MessageBox.Show("用户卡片列表右键注销卡片按钮:" & ResultJob.SelectToken("msg").ToString)

@@ -25,19 +25,19 @@ Partial Public Class FrmMain
             Dim userCardPassword As String = M1Comm.ReadKey("FFFFFFFFFFFF")
             ' An empty result from ReadKey means the card did not open with that key. A card that
             ' opens with the first key is rekeyed to the second one before initialisation;
-            ' otherwise it is read again with the second key.
+            ' otherwise it is read again with the second key, and a card that opens with neither
+            ' ends the reissue.
             If userCardPassword <> "" Then
-                If Not M1Comm.WriteNewKey("FFFFFFFFFFFF", "010F0A050409", userCardPassword) Then
+                If Not M1Comm.WriteNewKey("FFFFFFFFFFFF", SecretKey, userCardPassword) Then
                     MessageBox.Show("卡片密码修改失败！")
                     Return
                 End If
             Else
                 M1Comm.GetICCardNumber()
-                userCardPassword = M1Comm.ReadKey("010F0A050409")
-                ' This branch shows a message but does not return, so initialisation and
-                ' registration still go ahead.
+                userCardPassword = M1Comm.ReadKey(SecretKey)
                 If userCardPassword = "" Then
                     MessageBox.Show("卡片密码不正确，请咨询厂家！")
+                    Return
                 End If
             End If
             ModFunction.Delay(500)
@@ -107,12 +107,12 @@ Partial Public Class FrmMain
             Dim uploadSuccess As Boolean = False
             Do
                 Dim WriteUserCardInfoSuccess As Boolean = False
-                ' This loop ends only when the write succeeds. There is no retry limit or cancel,
-                ' and each failure shows a message and waits 500 ms before the next attempt.
+                ' This loop ends when the write succeeds or the operator declines another try; each
+                ' retry waits 500 ms.
                 If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), 48, 62) Then
                     uploadSuccess = True
                 Else
-                    MessageBox.Show("写卡未成功，将重新写卡！")
+                    If MsgBox("写卡未成功，是否重新写卡？", MsgBoxStyle.YesNo, "操作提示") <> MsgBoxResult.Yes Then Return
                     Delay(500)
                     Continue Do
                 End If
@@ -127,6 +127,11 @@ Partial Public Class FrmMain
             Dim handleIcCardStatusRespone As String = HttpComm.HttpPost("/api/icCard/editStatus", handleParameter.ToString())
             If handleIcCardStatusRespone = "" Then
                 MessageBox.Show("补卡：未能连接服务器，请联系管理员！")
+                Return
+            End If
+            Dim handleJson As JObject = JObject.Parse(handleIcCardStatusRespone)
+            If handleJson.SelectToken("result_code").ToString <> "0" Then
+                MessageBox.Show("补卡：" & handleJson.SelectToken("msg").ToString)
                 Return
             End If
 
@@ -170,7 +175,7 @@ Partial Public Class FrmMain
                 If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), 48, 62) Then
                     uploadSuccess = True
                 Else
-                    MessageBox.Show("更改卡片类型：写卡未成功，将重新写卡！")
+                    If MsgBox("更改卡片类型：写卡未成功，是否重新写卡？", MsgBoxStyle.YesNo, "操作提示") <> MsgBoxResult.Yes Then Return
                     Delay(500)
                     Continue Do
                 End If
@@ -185,6 +190,11 @@ Partial Public Class FrmMain
             Dim handleIcCardStatusRespone As String = HttpComm.HttpPost("/api/icCard/editStatus", handleParameter.ToString())
             If handleIcCardStatusRespone = "" Then
                 MessageBox.Show("补卡禁用原卡：未能连接服务器，请联系管理员！")
+                Return
+            End If
+            Dim handleJson As JObject = JObject.Parse(handleIcCardStatusRespone)
+            If handleJson.SelectToken("result_code").ToString <> "0" Then
+                MessageBox.Show("补卡禁用原卡：" & handleJson.SelectToken("msg").ToString)
                 Return
             End If
 
@@ -357,9 +367,9 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub BtnOpen_Click_1(sender As Object, e As EventArgs) Handles BtnOpen.Click
-        OFDCheck.ShowDialog()
-        ' Cancelling the dialog leaves FileName at its designer default, so that value ends the
-        ' handler here.
+        ' Cancelling the dialog ends the handler here; so does FileName still at its designer
+        ' default.
+        If OFDCheck.ShowDialog() <> DialogResult.OK Then Return
         If OFDCheck.FileName = "OpenFileDialog1" Then Return
 
         Dim sr = New IO.StreamReader(OFDCheck.FileName, System.Text.Encoding.UTF8)

@@ -157,7 +157,7 @@ Public Class M1Comm
         Dim hxm As String
         ' The key is kept as 12 hex characters, one pair per byte, and turned into 6 bytes in
         ' Keyd.
-        hxm = "010F0A050409"
+        hxm = SecretKey
         If (Len(hxm) = 12) Then
         Else
             Return ""
@@ -273,7 +273,7 @@ Public Class M1Comm
         Dim Keyd(200) As Byte
         Dim rbuf(200) As Byte
         Dim hxm As String
-        hxm = "010F0A050409"
+        hxm = SecretKey
         If (Len(hxm) = 12) Then
         Else
             Return ""
@@ -404,7 +404,7 @@ Public Class M1Comm
         Debug.Print(CStr(Info.Length))
         Debug.Print(CStr("0000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000".Length))
         Dim hxm As String
-        hxm = "010F0A050409"
+        hxm = SecretKey
         If (Len(hxm) = 12) Then
         Else
 
@@ -527,7 +527,7 @@ Public Class M1Comm
 
         Dim s As List(Of String) = New List(Of String)
         Dim hxm As String
-        hxm = "010F0A050409"
+        hxm = SecretKey
         If (Len(hxm) = 12) Then
         Else
 
@@ -762,15 +762,17 @@ Public Class M1Comm
             s1 = s1 & Mid(str, 481, 20) & newcode
             Debug.Print("新卡片密码信息：" & s1)
             Debug.Print("新卡片密码信息长度：" & s1.Length.ToString)
-            ' Rows are cut every 32 characters. If newcode has another length, every row after the
-            ' first shifts and the length check below fails partway through.
+            ' Rows are cut every 32 characters. A short str or a newcode of another length would
+            ' shift the rows, so nothing is written unless the 16 rows come to 512 characters.
+            If s1.Length <> 16 * 32 Then
+                Return False
+            End If
             For i = 0 To (s1.Length / (32) - 1)
                 s.Add(Mid(s1, (i * 32) + 1, 32))
                 Debug.Print("密码" & i.ToString & "行：" & s(i))
             Next
             ' Sectors are written in order 0 to 15. A failure on a later sector leaves the earlier
-            ' ones already holding the new key block. A short str or missing row throws, and the
-            ' Catch turns that into False.
+            ' ones already holding the new key block.
             For hh = 0 To 15
                 If (Len(s(hh)) = 32) Then
 

@@ -1,6 +1,7 @@
 Module ModDefinition
     '全局常量定义
-    Public Const SecretKey As String = "010F0A050409"         '密钥
+    '设置 IC_CARD_KEY（环境变量）时取代下面的密钥
+    Public SecretKey As String = If(Environment.GetEnvironmentVariable("IC_CARD_KEY"), "010F0A050409")         '密钥
     Public Const OldKey As String = "FFFFFFFFFFFF"            '出产密钥
     ''' <summary>
     ''' Because this is a constant, branches that test it are fixed at compile time, so changing it

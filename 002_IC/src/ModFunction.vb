@@ -194,13 +194,13 @@ Module ModFunction
         Return t
     End Function
     ''' <summary>
-    ''' Scales a decimal string by count, converts it to hex, left-pads it with zeros to int
+    ''' Scales a decimal string by count, rounds it to a whole number, converts it to hex, left-pads it with zeros to int
     ''' characters and then reverses the byte order. Example: "12.34", 8, 100 gives 1234 = 4D2,
     ''' padded to "000004D2", returned as "D2040000".
     ''' </summary>
     Public Function DecToHex(ByVal str As String, ByVal int As Integer, ByVal count As Single) As String
         Dim hex As String = ""
-        str = CDbl(str) * count
+        str = Math.Round(CDbl(str) * count)
         ' Zero or negative values skip the loop, so the result is int zeros.
         While CDbl(str) > 0
             Dim temp As String = CDbl(str) Mod 16

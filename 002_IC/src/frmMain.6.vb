@@ -58,10 +58,11 @@ Partial Public Class FrmMain
                 Dim strPass As String
                 ' A non-empty result from the first key is taken to mean the card still opens with
                 ' it, so it is rekeyed to the second key before anything is written; an empty
-                ' result instead re-selects the card and tries the second key.
+                ' result instead re-selects the card and tries the second key, and a card that
+                ' opens with neither is not written.
                 strPass = M1Comm.ReadKey("FFFFFFFFFFFF") '检查一下密码
                 If (strPass <> "") Then
-                    If M1Comm.WriteNewKey("FFFFFFFFFFFF", "010F0A050409", strPass) = True Then
+                    If M1Comm.WriteNewKey("FFFFFFFFFFFF", SecretKey, strPass) = True Then
 
                     Else
                         MessageBox.Show("卡片密码修改失败！")
@@ -70,9 +71,10 @@ Partial Public Class FrmMain
                     End If
                 Else
                     M1Comm.GetICCardNumber()
-                    strPass = M1Comm.ReadKey("010F0A050409")
+                    strPass = M1Comm.ReadKey(SecretKey)
                     If (strPass = "") Then
                         MessageBox.Show("卡片密码不正确，请咨询厂家！")
+                        Return
                     End If
                 End If
                 Delay(500)
@@ -371,9 +373,9 @@ Partial Public Class FrmMain
     Private Sub TxtLineLength_TextChanged(sender As Object, e As EventArgs) Handles TxtLineLength.TextChanged
         Debug.Print("单位系数：" & TxtDanWeiXiShu.Text)
         ' Derived coefficient is round(length × unit factor × 0.00001 + 1, 3); for example, length
-        ' 500 and factor 2 give 500 × 2 × 0.00001 + 1 = 1.010. Both boxes must hold numbers, since
-        ' CDbl throws on empty or non-numeric text. Only edits to the line length box recompute
-        ' it.
+        ' 500 and factor 2 give 500 × 2 × 0.00001 + 1 = 1.010. Until both boxes hold numbers the
+        ' coefficient keeps its value. Only edits to the line length box recompute it.
+        If Not IsNumeric(TxtLineLength.Text) Or Not IsNumeric(TxtDanWeiXiShu.Text) Then Return
         SetCard.DianBiaoXiShu = DecToHex(Math.Round((CDbl(TxtLineLength.Text) * CDbl(TxtDanWeiXiShu.Text) * 0.00001 + 1), 3).ToString, 4, 1000)
     End Sub
 

@@ -39,6 +39,7 @@ Public Class CardStringTests
     Public Sub HexConversionsFollowTheirExamples()
         Assert.AreEqual("D2040000", DecToHex("12.34", 8, 100))
         Assert.AreEqual("00000000", DecToHex("0", 8, 100))
+        Assert.AreEqual("7C000000", DecToHex("1.235", 8, 100))
         Assert.AreEqual(12.34, HexToDec("D2040000", 100), 0.000001)
         Assert.AreEqual(0, HexToDec("", 100))
     End Sub

@@ -126,6 +126,12 @@ Public Class CardTests
         Type(M, "TxtUserCardRecharge", "")
         Assert.AreEqual({"请输入充值金额，然后再点击充值按钮！"}, Click(M, "BtnUserCardRecharge"))
         Type(M, "TxtUserCardRecharge", "20")
+        ServerPort = "1"
+        Try
+            Assert.AreEqual({"卡片充值：未能连接服务器，请联系管理员！"}, Click(M, "BtnUserCardRecharge"))
+        Finally
+            ServerPort = Environment.GetEnvironmentVariable("IC_SERVER_PORT")
+        End Try
         Click(M, "BtnUserCardRecharge")
         Assert.AreEqual("充值成功！请取走卡片！", Read(M, "LblUserCardResult"))
         StringAssert.StartsWith("D0070000", Block(61))
@@ -144,7 +150,7 @@ Public Class CardTests
     End Sub
 
     <Test>
-    Public Sub CancelRefusedByTheServerWritesTheOldDataBack()
+    Public Sub CancelRefusedOrUnansweredByTheServerWritesTheOldDataBack()
         M()
         PlaceCard("053455AA010005000000A2860100000000000000000000000000000000000000AAAA02000000E307E803D0075E010000")
         ReadCard()
@@ -152,6 +158,13 @@ Public Class CardTests
         Assert.AreEqual("卡片注销:卡片不存在", shown.Last)
         Assert.AreEqual("注销失败！请重新注销卡片！", Read(M, "LblUserCardResult"))
         Assert.AreEqual("053455AA010005000000A28601000000", Block(48))
+        Assert.AreEqual("AAAA02000000E307E803D0075E010000", Block(60))
+        ServerPort = "1"
+        Try
+            Assert.AreEqual("卡片注销：未能连接服务器，请联系管理员！", Click(M, "BtnCardLogout").Last)
+        Finally
+            ServerPort = Environment.GetEnvironmentVariable("IC_SERVER_PORT")
+        End Try
         Assert.AreEqual("AAAA02000000E307E803D0075E010000", Block(60))
     End Sub
 
@@ -187,9 +200,17 @@ Public Class CardTests
         Api("icCard/updateInfo", $"icBh={oldUid}&icBalance=15&icSpw=4")
         ReadCard() ' the operator has been on 用户卡管理 before
         Reissue(old, DialogResult.Yes, DialogResult.No)
-        File.WriteAllBytes(Fixture.CardFile, {})
         Assert.IsTrue(Ctl(Of Button)(M, "BtnBuKa").Enabled, "补卡 cannot be clicked")
         Type(M, "TxtMbh", n)
+        ' a card that opens with neither key is not registered
+        PlaceCard("")
+        For b = 3 To 63 Step 4
+            SetBlock(b, "FFFFFFFFFFFFFF078069A1A2A3A4A5A6")
+        Next
+        Array.ForEach({DialogResult.OK, DialogResult.Yes}, AddressOf Ui.Answers.Enqueue)
+        Assert.Contains("卡片密码不正确，请咨询厂家！", Click(M, "BtnBuKa"))
+        Assert.AreEqual(0, Api("icCard/list", "areaId=5&icMBh=" & n)("data").Count)
+        File.WriteAllBytes(Fixture.CardFile, {})
         Array.ForEach({DialogResult.OK, DialogResult.Yes}, AddressOf Ui.Answers.Enqueue)
         Assert.Contains("补卡完成，请取走卡片!", Click(M, "BtnBuKa"))
         StringAssert.StartsWith("DC05000090010000", Block(61))
@@ -302,6 +323,25 @@ Public Class CardTests
         StringAssert.StartsWith("10270000", Block(54))
         Assert.AreEqual("05000000", Block(61).Substring(12, 8))
         Assert.AreEqual({"非空白卡片,不能操作！"}, OpenSetCard())
+    End Sub
+
+    <Test>
+    Public Sub OpeningASettingCardStopsAtARefusedLoginOrANonNumericLineLength()
+        M()
+        PlaceCard("")
+        Login.Password = "654321"
+        Try
+            Assert.AreEqual({"设置卡开卡：用户名或密码错误"}, OpenSetCard())
+        Finally
+            Login.Password = "123456"
+        End Try
+        Type(M, "TxtLineLength", "")
+        Try
+            Assert.AreEqual({"线路长度或单位系数不正确，请重新输入！"}, OpenSetCard())
+        Finally
+            Type(M, "TxtLineLength", "0")
+        End Try
+        Assert.AreEqual(New String("0"c, 32), Block(48))
     End Sub
 
     <Test>

@@ -46,6 +46,31 @@ Public Class LoginTests
         End Try
     End Sub
 
+    <Test>
+    Public Sub AnAnswerThatIsNotJsonIsReported()
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Threading.Tasks.Task.Run(
+            Sub()
+                Using c = l.AcceptTcpClient(), s = c.GetStream()
+                    s.Read(New Byte(65535) {}, 0, 65536)
+                    Dim r = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: 8" & vbCrLf & vbCrLf & "not json")
+                    s.Write(r, 0, r.Length)
+                End Using
+            End Sub)
+        Dim port = ServerPort
+        ServerPort = CType(l.LocalEndpoint, Net.IPEndPoint).Port.ToString
+        Try
+            Dim shown = TryLogin("admin", "123456")
+            Assert.AreEqual(1, shown.Count)
+            StringAssert.StartsWith("用户登录：", shown(0))
+            StringAssert.DoesNotContain("未能连接服务器", shown(0))
+        Finally
+            ServerPort = port
+            l.Stop()
+        End Try
+    End Sub
+
     ' J31: closing the login window or the main window ends the program: every window closes.
     <Test>
     Public Sub ClosingEitherWindowEndsTheProgram()

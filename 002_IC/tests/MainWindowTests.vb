@@ -92,7 +92,27 @@ Public Class MainWindowTests
         Ctl(Of Timer)(m, "TimerListUpdate").Interval = 50
         Try
             Assert.IsTrue(Until(Function() Column(m, "DgvAllWaterUser", 1).Contains("定时")))
+            ' With no server a refresh's message holds the timer: no refresh comes due while it is
+            ' open.
+            Dim t = Ctl(Of Timer)(m, "TimerListUpdate")
+            t.Interval = 10
+            Dim piled = False
+            Dim probe As New Timer With {.Interval = 5}
+            AddHandler probe.Tick, Sub()
+                                       If Not t.Enabled OrElse Not Application.OpenForms.Cast(Of Form).Any(Function(x) x.Visible And x.GetType().Name = "MessageBoxForm") Then Return
+                                       piled = True
+                                       ' the server back and the minute restored let the test go on
+                                       ServerPort = Environment.GetEnvironmentVariable("IC_SERVER_PORT")
+                                       t.Interval = 60000
+                                   End Sub
+            probe.Start()
+            ServerPort = "1"
+            Until(Function() False, 1000)
+            probe.Dispose()
+            Assert.IsFalse(piled)
+            Assert.IsTrue(Ctl(Of Timer)(m, "TimerListUpdate").Enabled)
         Finally
+            ServerPort = Environment.GetEnvironmentVariable("IC_SERVER_PORT")
             Ctl(Of Timer)(m, "TimerListUpdate").Interval = 60000
         End Try
     End Sub

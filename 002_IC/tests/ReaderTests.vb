@@ -36,6 +36,7 @@ Public Class ReaderTests
         Dim keys = M1Comm.ReadKey("FFFFFFFFFFFF")
         Assert.AreEqual(String.Concat(Enumerable.Repeat("FFFFFFFFFFFFFF078069FFFFFFFFFFFF", 16)), keys)
         Assert.AreEqual("", M1Comm.ReadKey("010F0A050409"))
+        Assert.IsFalse(M1Comm.WriteNewKey("FFFFFFFFFFFF", "010F0A050409", ""))
         Assert.IsTrue(M1Comm.WriteNewKey("FFFFFFFFFFFF", "010F0A050409", keys))
         Assert.AreEqual("", M1Comm.ReadKey("FFFFFFFFFFFF"))
         M1Comm.GetICCardNumber()
