@@ -89,12 +89,12 @@ Public Class MainWindowTests
     Public Sub ListTimerReloadsTheLists()
         Dim m = Main()
         Api("icPerson/add", "icuName=定时&icuCordId=370102199001999999&icuTel=13800009999&icuAdress=x&dicId=370102001&icuNum=1&areaId=5")
-        Ctl(Of Timer)(m, "TimerListUpdate").Interval = 50
+        Dim t = Ctl(Of Timer)(m, "TimerListUpdate")
+        t.Interval = 50
         Try
             Assert.IsTrue(Until(Function() Column(m, "DgvAllWaterUser", 1).Contains("定时")))
             ' With no server a refresh's message holds the timer: no refresh comes due while it is
             ' open.
-            Dim t = Ctl(Of Timer)(m, "TimerListUpdate")
             t.Interval = 10
             Dim piled = False
             Dim probe As New Timer With {.Interval = 5}
@@ -110,10 +110,10 @@ Public Class MainWindowTests
             Until(Function() False, 1000)
             probe.Dispose()
             Assert.IsFalse(piled)
-            Assert.IsTrue(Ctl(Of Timer)(m, "TimerListUpdate").Enabled)
+            Assert.IsTrue(t.Enabled)
         Finally
             ServerPort = Environment.GetEnvironmentVariable("IC_SERVER_PORT")
-            Ctl(Of Timer)(m, "TimerListUpdate").Interval = 60000
+            t.Interval = 60000
         End Try
     End Sub
 
