@@ -2,7 +2,7 @@
 """Stand-in for the backend web server of the IC card management program.
 
 The real server cannot be had here, so this one was written from the program's own calls
-(HttpComm.HttpPost and its callers in 002_IC/src). Usage: python3 server.py PORT
+(HttpComm.HttpPost and its callers in IC卡管理终端/src). Usage: python3 server.py PORT
 It serves http://127.0.0.1:PORT/charts/api/... ; the program sends its parameters as a query
 string (and again as the body, which is read and ignored). Every answer is a JSON object
 {"result_code": 0 success / 1 refusal, "msg": ..., "data": ...}.
