@@ -197,7 +197,7 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub BtnUnLocked_Click(sender As Object, e As EventArgs) Handles BtnUnLocked.Click
         If MsgBox("卡片正在使用中，请确定是否解锁？", vbYesNo, "操作提示") = vbYes Then
-            Dim strPass As String
+            Dim strCardInfo As String
             Dim strIsOK As Boolean = False
             TxtUserCardNumber.Text = M1Comm.GetICCardNumber()
             If TxtUserCardNumber.Text = "" Then
@@ -205,9 +205,9 @@ Partial Public Class FrmMain
                 Return
             End If
             ' Blocks 48 to 62 are the same range every read and write in this form uses.
-            strPass = M1Comm.ReadUserCardInfo(48, 62)
-            Debug.Print("卡片信息：" & strPass & "长度：" & strPass.Length.ToString)
-            UserCard = BreakUserCardInfo(strPass)
+            strCardInfo = M1Comm.ReadUserCardInfo(48, 62)
+            Debug.Print("卡片信息：" & strCardInfo & "长度：" & strCardInfo.Length.ToString)
+            UserCard = BreakUserCardInfo(strCardInfo)
             UserCard.Status = "AAAA"
             Dim IsSuccess As Boolean = False
 
@@ -382,7 +382,7 @@ Partial Public Class FrmMain
     Private Sub BtnRefresh_Click(sender As Object, e As EventArgs) Handles BtnRefresh.Click
         LblUserCardResult.Text = "正在读取卡片信息，不要移动卡片，请稍后。。。"
         MessageBox.Show("请将读卡器附近其余卡片取走，只留一张在读卡器上，然后点击确定按钮！")
-        Dim strPass As String
+        Dim strCardInfo As String
         Dim CardIdFlag As Boolean = False
         ' The card number box is overwritten on every read, and the record queries depend on it.
         TxtUserCardNumber.Text = M1Comm.GetICCardNumber()
@@ -390,12 +390,12 @@ Partial Public Class FrmMain
         If TxtUserCardNumber.Text = "" Then
             MessageBox.Show("未能获取卡片编号，请重试！")
         Else
-            strPass = M1Comm.ReadUserCardInfo(48, 62)
+            strCardInfo = M1Comm.ReadUserCardInfo(48, 62)
 
-            Debug.Print("卡片信息：" & strPass & "长度：" & strPass.Length.ToString)
+            Debug.Print("卡片信息：" & strCardInfo & "长度：" & strCardInfo.Length.ToString)
             ' Blank means exactly 16 × 8 = 128 zero characters; a read of any other length or
             ' content goes on to the header check.
-            If strPass = "00000000" & "00000000" & "00000000" & "00000000" &
+            If strCardInfo = "00000000" & "00000000" & "00000000" & "00000000" &
                             "00000000" & "00000000" & "00000000" & "00000000" &
                             "00000000" & "00000000" & "00000000" & "00000000" &
                             "00000000" & "00000000" & "00000000" & "00000000" Then
@@ -404,19 +404,19 @@ Partial Public Class FrmMain
             Else
                 ' Mid is 1-based; the first 8 hex characters must equal the fixed header, and
                 ' anything else is rejected before parsing.
-                If Mid(strPass, 1, 8) <> "053455AA" Then
+                If Mid(strCardInfo, 1, 8) <> "053455AA" Then
                     MessageBox.Show("非法卡片，请使用正确卡片!")
                     LblUserCardResult.Text = "非法卡片，请使用正确卡片!"
                 Else
                     ' Characters 9 to 12 equal to "0300" mark a card that is not a user card,
                     ' which is refused here.
-                    If Mid(strPass, 9, 4) = "0300" Then
+                    If Mid(strCardInfo, 9, 4) = "0300" Then
                         MessageBox.Show("非用户卡，无法读取，请放置用户卡，再点击读取按钮！")
-                    ElseIf Not IsUsed(strPass) = "" Then
-                        MessageBox.Show("您的卡片正在" & HexToDec(IsUsed(strPass), 1).ToString & "号机井使用，不能进行任何操作！")
-                        LblUserCardResult.Text = "您的卡片正在" & HexToDec(IsUsed(strPass), 1).ToString & "号机井使用，不能进行任何操作！"
+                    ElseIf Not IsUsed(strCardInfo) = "" Then
+                        MessageBox.Show("您的卡片正在" & HexToDec(IsUsed(strCardInfo), 1).ToString & "号机井使用，不能进行任何操作！")
+                        LblUserCardResult.Text = "您的卡片正在" & HexToDec(IsUsed(strCardInfo), 1).ToString & "号机井使用，不能进行任何操作！"
                     Else
-                        UserCard = BreakUserCardInfo(strPass)
+                        UserCard = BreakUserCardInfo(strCardInfo)
                         ShowUserCard(UserCard)
                         ' Cards other than 普通卡 are updated from the server before the year is
                         ' stamped and the card rewritten.

@@ -48,11 +48,11 @@ Partial Public Class FrmMain
             parameter.Append("&devMBh=" & TxtMbh.Text)
             parameter.Append("&icType=" & DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(1).Value.ToString)
             Dim icuCordId As String = ""
-            For jvCompany As Integer = 0 To DgvAllWaterUser.Rows.Count - 1
+            For i As Integer = 0 To DgvAllWaterUser.Rows.Count - 1
                 ' Cells(9) of the card row is matched against column 0 of the water-user grid. If
                 ' nothing matches, icuCordId is sent empty.
-                If DgvAllWaterUser.Rows(jvCompany).Cells(0).Value = DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(9).Value Then
-                    icuCordId = DgvAllWaterUser.Rows(jvCompany).Cells(2).Value
+                If DgvAllWaterUser.Rows(i).Cells(0).Value = DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(9).Value Then
+                    icuCordId = DgvAllWaterUser.Rows(i).Cells(2).Value
                     Exit For
                 End If
             Next
@@ -80,13 +80,13 @@ Partial Public Class FrmMain
             End If
             UserCard.Style = DecToHex(DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(1).Value.ToString, 4, 1)
             UserCard.Terminal = DecToHex(DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(2).Value.ToString, 12, 1)
-            Dim devMBh As String
-            For jvCompany As Integer = 0 To DgvAllTerminal.Rows.Count - 1
+            Dim wellBh As String
+            For i As Integer = 0 To DgvAllTerminal.Rows.Count - 1
                 ' If no terminal row matches the card's terminal number, UserCard.Well keeps
                 ' whatever value it already had.
-                If DgvAllTerminal.Rows(jvCompany).Cells(0).Value = DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(2).Value.ToString Then
-                    devMBh = DgvAllTerminal.Rows(jvCompany).Cells(1).Value
-                    UserCard.Well = DecToHex(devMBh, 8, 1)
+                If DgvAllTerminal.Rows(i).Cells(0).Value = DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(2).Value.ToString Then
+                    wellBh = DgvAllTerminal.Rows(i).Cells(1).Value
+                    UserCard.Well = DecToHex(wellBh, 8, 1)
                     Exit For
                 End If
             Next
@@ -104,19 +104,19 @@ Partial Public Class FrmMain
             If TxtUserCardStyle.Text <> "普通卡" Then
                 CardInfoUpdate(icbh)
             End If
-            Dim uploadSuccess As Boolean = False
+            Dim writeSuccess As Boolean = False
             Do
                 Dim WriteUserCardInfoSuccess As Boolean = False
                 ' This loop ends when the write succeeds or the operator declines another try; each
                 ' retry waits 500 ms.
                 If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), 48, 62) Then
-                    uploadSuccess = True
+                    writeSuccess = True
                 Else
                     If MsgBox("写卡未成功，是否重新写卡？", MsgBoxStyle.YesNo, "操作提示") <> MsgBoxResult.Yes Then Return
                     Delay(500)
                     Continue Do
                 End If
-            Loop While Not uploadSuccess
+            Loop While Not writeSuccess
 
             '禁用原卡
             CardInfoEmpty(DgvUserCard.Rows(DgvUserCard.CurrentCell.RowIndex).Cells(11).Value.ToString)
@@ -142,7 +142,7 @@ Partial Public Class FrmMain
             TxtUserCardNumber.Text = icbh
             BtnReadCardInformation.Enabled = True
         Else
-            ' This is the settlement-card path. It takes type, user, terminal and land from buKa
+            ' This is the settlement-card path. It takes type, user, terminal and land from BuKa
             ' instead of the grid row, and it changes only UserCard.Style before rewriting, so the
             ' other card fields stay as already loaded.
             Dim isUploaded As Boolean = False
@@ -151,11 +151,11 @@ Partial Public Class FrmMain
             Dim parameter As New StringBuilder
             parameter.Append("?icBh=" & icbh)
             parameter.Append("&devMBh=" & TxtMbh.Text)
-            parameter.Append("&icType=" & buKa.Type)
-            parameter.Append("&icuCordId=" & buKa.ID)
+            parameter.Append("&icType=" & BuKa.Type)
+            parameter.Append("&icuCordId=" & BuKa.ID)
             parameter.Append("&userid=" & Login.id)
-            parameter.Append("&devBh=" & buKa.Terminal)
-            parameter.Append("&icMu=" & buKa.Land)
+            parameter.Append("&devBh=" & BuKa.Terminal)
+            parameter.Append("&icMu=" & BuKa.Land)
             Dim respone As String = HttpComm.HttpPost("/api/icCard/add", parameter.ToString())
             If respone = "" Then
                 MessageBox.Show("补卡开新卡：未能连接服务器，请联系管理员！")
@@ -168,18 +168,18 @@ Partial Public Class FrmMain
                 Return
             End If
             CardInfoUpdate(icbh)
-            UserCard.Style = DecToHex(buKa.Type, 4, 1)
-            Dim uploadSuccess As Boolean = False
+            UserCard.Style = DecToHex(BuKa.Type, 4, 1)
+            Dim writeSuccess As Boolean = False
             Do
                 Dim WriteUserCardInfoSuccess As Boolean = False
                 If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), 48, 62) Then
-                    uploadSuccess = True
+                    writeSuccess = True
                 Else
                     If MsgBox("更改卡片类型：写卡未成功，是否重新写卡？", MsgBoxStyle.YesNo, "操作提示") <> MsgBoxResult.Yes Then Return
                     Delay(500)
                     Continue Do
                 End If
-            Loop While Not uploadSuccess
+            Loop While Not writeSuccess
 
             '禁用原卡
             CardInfoEmpty(UserCard.Icbh)
@@ -376,20 +376,20 @@ Partial Public Class FrmMain
         Dim fileData As String = sr.ReadToEnd
         sr.Close()
 
-        Dim [single](19) As String
+        Dim fields(19) As String
         Dim bfind As Boolean = False
         ' The file is split on CR LF. A file with bare LF line endings arrives as a single line.
         Dim listArray() As String = Split(fileData, vbNewLine)
         ' Lines are scanned from the end of the file backwards, so the hit kept is the matching
         ' line nearest the end.
         For i As Integer = 0 To listArray.Count - 1
-            [single] = New String(19) {}
-            [single] = Split(listArray(listArray.Count - 1 - i), ",")
+            fields = New String(19) {}
+            fields = Split(listArray(listArray.Count - 1 - i), ",")
             ' Only lines with exactly 20 comma-separated fields are considered. Field 3 holds the
             ' card number with "0000" in front, so an 8-character number is compared as 12
             ' characters.
-            If [single].Count = 20 Then
-                If [single](3) = "0000" & TxtUserCardNumber.Text Then
+            If fields.Count = 20 Then
+                If fields(3) = "0000" & TxtUserCardNumber.Text Then
                     bfind = True
                     Exit For
                 End If
@@ -397,13 +397,13 @@ Partial Public Class FrmMain
         Next
         If bfind Then
             ' Field 4 is shown as the pump-off time and field 11 as the card balance.
-            LblCheck.Text = "发现数据记录：关泵时间：" & [single](4) & "；卡内余额：" & [single](11)
-            Dim result As String = MsgBox("发现数据记录：关泵时间：" & [single](4) & "；卡内余额：" & [single](11) & vbNewLine & "按照查到的数据记录补卡请点击'是'按钮，按照平台记录补卡请点击'否'按钮，取消补卡操作请点击'取消'按钮！", MsgBoxStyle.YesNoCancel, "操作提示")
+            LblCheck.Text = "发现数据记录：关泵时间：" & fields(4) & "；卡内余额：" & fields(11)
+            Dim result As String = MsgBox("发现数据记录：关泵时间：" & fields(4) & "；卡内余额：" & fields(11) & vbNewLine & "按照查到的数据记录补卡请点击'是'按钮，按照平台记录补卡请点击'否'按钮，取消补卡操作请点击'取消'按钮！", MsgBoxStyle.YesNoCancel, "操作提示")
             Select Case result
                 Case Is = MsgBoxResult.Yes
                     ' "Yes" copies the balance found in the file into the balance box used for the
                     ' reissue. "No" leaves the balance taken from the platform in place.
-                    TxtUserCardOverage.Text = [single](11).ToString
+                    TxtUserCardOverage.Text = fields(11).ToString
                     BtnBuKa.Visible = True
                     BtnBuKa.Enabled = True
                     LblMbh.Visible = True

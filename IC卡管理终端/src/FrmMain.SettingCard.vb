@@ -7,7 +7,7 @@ Partial Public Class FrmMain
     Inherits Form
 
     Private Sub BtnCreatNewSetCard_Click(sender As Object, e As EventArgs) Handles BtnCreatNewSetCard.Click
-        Dim V_cardNumber As String
+        Dim cardNumber As String
         Dim V_blankNumber As String
 
 
@@ -116,10 +116,10 @@ Partial Public Class FrmMain
         Dim V_errorType As Boolean = False '是否发生错误
 
 
-        V_cardNumber = M1Comm.GetICCardNumber    '获取卡号
-        Dim V_key As String = M1Comm.ReadKey("FFFFFFFFFFFF")
-        If V_key <> "" Then
-            If M1Comm.WriteNewKey("FFFFFFFFFFFF", SecretKey, V_key) = True Then
+        cardNumber = M1Comm.GetICCardNumber    '获取卡号
+        Dim cardKey As String = M1Comm.ReadKey("FFFFFFFFFFFF")
+        If cardKey <> "" Then
+            If M1Comm.WriteNewKey("FFFFFFFFFFFF", SecretKey, cardKey) = True Then
                 '写入密码成功
             Else
                 MessageBox.Show("卡片密码修改失败！")
@@ -129,25 +129,25 @@ Partial Public Class FrmMain
         Else
             '再次获取卡号
             M1Comm.GetICCardNumber()
-            V_key = M1Comm.ReadKey(SecretKey)
-            If V_key = "" Then
+            cardKey = M1Comm.ReadKey(SecretKey)
+            If cardKey = "" Then
                 MessageBox.Show("卡片密码不正确，请咨询厂家！")
             End If
         End If
 
-        TxtSetCardNumber.Text = V_cardNumber        '将卡号放入文本框
+        TxtSetCardNumber.Text = cardNumber        '将卡号放入文本框
         If TxtSetCardNumber.Text <> "" Then
-            ModDefinition.SetCard.Number = V_cardNumber
+            ModDefinition.SetCard.Number = cardNumber
         Else
             LblSettingCardOperateResult.Text = "获取卡号失败，将重新获取，请确卡片放置正确！"
 
             Return
         End If
         Dim V_readCardInfo As Boolean = False  '判断设置卡是否已经存在
-        Dim V_settingCard As String
-        V_settingCard = M1Comm.ReadSetCardInfo(48, 61)
+        Dim settingCard As String
+        settingCard = M1Comm.ReadSetCardInfo(48, 61)
 
-        If Mid(V_settingCard, 1, 8) <> "00000000" Then      '读卡，如果卡中有数据，则不能发卡
+        If Mid(settingCard, 1, 8) <> "00000000" Then      '读卡，如果卡中有数据，则不能发卡
             MessageBox.Show("非空白卡片,不能操作！")        '提示不能发卡
             Return  '退出，不再发卡
         Else
@@ -168,32 +168,32 @@ Partial Public Class FrmMain
         LblSettingCardOperateResult.Text = "正在读取设置卡信息，请稍后。。。!"
         MessageBox.Show("请将读卡器附近其余卡片取走，只留一张在读卡器上，然后点击确定按钮！")
         Dim V_errorType As Boolean = False  '是否错误判断
-        Dim V_blankNumber As String
+        Dim setCardInfo As String
         TxtSetCardNumber.Text = M1Comm.GetICCardNumber  '获取卡号
         If TxtSetCardNumber.Text = "" Then
             MessageBox.Show("未能获取卡片编号，请重试！")
 
             Return
         End If
-        V_blankNumber = M1Comm.ReadSetCardInfo(48, 61)
+        setCardInfo = M1Comm.ReadSetCardInfo(48, 61)
         Delay(500)
-        Debug.Print("设置卡信息：" + V_blankNumber + "长度：" + V_blankNumber.Length().ToString())
-        If V_blankNumber = "0000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000" Then
+        Debug.Print("设置卡信息：" + setCardInfo + "长度：" + setCardInfo.Length().ToString())
+        If setCardInfo = "0000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000" Then
             MessageBox.Show("空白卡片，可用于开卡")
         Else
-            If Mid(V_blankNumber, 9, 4) <> "0300" Then        '卡段1 4字节
+            If Mid(setCardInfo, 9, 4) <> "0300" Then        '卡段1 4字节
 
                 MessageBox.Show("非设置卡，请放置设置卡，再点读取按钮！")
 
             Else        '卡段2 24字节
-                If Mid(V_blankNumber, 237, 8) <> DecToHex(Login.village, 8, 1) Then
+                If Mid(setCardInfo, 237, 8) <> DecToHex(Login.village, 8, 1) Then
                     MessageBox.Show("非本区设置卡，无法进行任何操作！", "警告")
 
                 Else
                     LblSettingCardOperateResult.Text = "读取卡片信息成功!"
 
                     '显示数据
-                    ModDefinition.SetCard = BreakSetCardInfo(V_blankNumber)
+                    ModDefinition.SetCard = BreakSetCardInfo(setCardInfo)
                     ShowSetCard(ModDefinition.SetCard)
                     BtnSetCardChange.Visible = True
                 End If
