@@ -55,14 +55,14 @@ Public Class FrmLogin
                     End If
                 Next
                 If sjqd.Count = 8 Then
-                    Login.wjt1 = sjqd(0).ToString
-                    Login.wjt2 = sjqd(1).ToString
-                    Login.wjt3 = sjqd(2).ToString
-                    Login.wjt4 = sjqd(3).ToString
-                    Login.wdj1 = sjqd(4).ToString
-                    Login.wdj2 = sjqd(5).ToString
-                    Login.wdj3 = sjqd(6).ToString
-                    Login.wdj4 = sjqd(7).ToString
+                    Login.wjt1 = sjqd(0)
+                    Login.wjt2 = sjqd(1)
+                    Login.wjt3 = sjqd(2)
+                    Login.wjt4 = sjqd(3)
+                    Login.wdj1 = sjqd(4)
+                    Login.wdj2 = sjqd(5)
+                    Login.wdj3 = sjqd(6)
+                    Login.wdj4 = sjqd(7)
                 Else
                     Login.wjt1 = "0"
                     Login.wjt2 = "0"
@@ -76,14 +76,14 @@ Public Class FrmLogin
                 End If
 
                 If djjqd.Count = 8 Then
-                    Login.ejt1 = djjqd(0).ToString
-                    Login.ejt2 = djjqd(1).ToString
-                    Login.ejt3 = djjqd(2).ToString
-                    Login.ejt4 = djjqd(3).ToString
-                    Login.edj1 = djjqd(4).ToString
-                    Login.edj2 = djjqd(5).ToString
-                    Login.edj3 = djjqd(6).ToString
-                    Login.edj4 = djjqd(7).ToString
+                    Login.ejt1 = djjqd(0)
+                    Login.ejt2 = djjqd(1)
+                    Login.ejt3 = djjqd(2)
+                    Login.ejt4 = djjqd(3)
+                    Login.edj1 = djjqd(4)
+                    Login.edj2 = djjqd(5)
+                    Login.edj3 = djjqd(6)
+                    Login.edj4 = djjqd(7)
                 Else
                     Login.ejt1 = "0"
                     Login.ejt2 = "0"

@@ -53,16 +53,15 @@ Partial Public Class FrmMain
                 End If
             Else
                 MessageBox.Show("请将新卡片放到读卡器上，并确保读卡器周围没有其他卡片！", "操作提示")
-                Dim CardIdFlag As Boolean = False
-                Dim strTempID As String = M1Comm.GetICCardNumber()
+                M1Comm.GetICCardNumber()
                 Dim strPass As String
                 ' A non-empty result from the first key is taken to mean the card still opens with
                 ' it, so it is rekeyed to the second key before anything is written; an empty
                 ' result instead re-selects the card and tries the second key, and a card that
                 ' opens with neither is not written.
-                strPass = M1Comm.ReadKey("FFFFFFFFFFFF") '检查一下密码
+                strPass = M1Comm.ReadKey(OldKey) '检查一下密码
                 If (strPass <> "") Then
-                    If M1Comm.WriteNewKey("FFFFFFFFFFFF", SecretKey, strPass) = True Then
+                    If M1Comm.WriteNewKey(OldKey, SecretKey, strPass) = True Then
 
                     Else
                         MessageBox.Show("卡片密码修改失败！")
@@ -114,7 +113,7 @@ Partial Public Class FrmMain
                 ' pause between tries; declining returns before the success message, so the
                 ' operator is only told to go to the terminal after a good write.
                 Do
-                    If M1Comm.WriteToUserCardInfo(GetUserCardString(UserCard), 48, 62) = True Then
+                    If M1Comm.WriteToUserCardInfo(GetUserCardString(UserCard), CardBegin, 62) = True Then
                         LblAddNewCardOperateResult.Text = "结算卡开卡成功！"
                         IsSuccess = True
                     Else
@@ -198,20 +197,18 @@ Partial Public Class FrmMain
     Private Sub BtnUnLocked_Click(sender As Object, e As EventArgs) Handles BtnUnLocked.Click
         If MsgBox("卡片正在使用中，请确定是否解锁？", vbYesNo, "操作提示") = vbYes Then
             Dim strCardInfo As String
-            Dim strIsOK As Boolean = False
             TxtUserCardNumber.Text = M1Comm.GetICCardNumber()
             If TxtUserCardNumber.Text = "" Then
                 MessageBox.Show("未能获取卡片编号，请重试！")
                 Return
             End If
             ' Blocks 48 to 62 are the same range every read and write in this form uses.
-            strCardInfo = M1Comm.ReadUserCardInfo(48, 62)
+            strCardInfo = M1Comm.ReadUserCardInfo(CardBegin, 62)
             Debug.Print("卡片信息：" & strCardInfo & "长度：" & strCardInfo.Length.ToString)
             UserCard = BreakUserCardInfo(strCardInfo)
             UserCard.Status = "AAAA"
-            Dim IsSuccess As Boolean = False
 
-            If M1Comm.WriteToUserCardInfo(GetUserCardString(UserCard), 48, 62) = True Then
+            If M1Comm.WriteToUserCardInfo(GetUserCardString(UserCard), CardBegin, 62) = True Then
                 LblUserCardResult.Text = "解锁成功！请取走卡片！"
             Else
                 LblUserCardResult.Text = "IC卡解锁失败，请重新解锁!"
@@ -246,7 +243,7 @@ Partial Public Class FrmMain
 
             End If
             Dim strPara As New StringBuilder
-            strPara.Append("?icCardId=" & TxtUserCardNumber.Text.ToString)
+            strPara.Append("?icCardId=" & TxtUserCardNumber.Text)
             strPara.Append("&userid=" & Login.id)
             ' Only the first page of records is requested.
             strPara.Append("&page=1")
@@ -263,7 +260,7 @@ Partial Public Class FrmMain
             ' title.
             If JsonSerilize.SelectToken("result_code").ToString = "0" Then
                 Dim strData As String = JsonSerilize.SelectToken("data").ToString
-                Debug.Print("充值记录：" & strData.ToString)
+                Debug.Print("充值记录：" & strData)
                 Dim JList As JArray = GetList(strData)
                 ' devMBh is read from the top level of the response, not from data, and passed to
                 ' the grid filler.
@@ -281,7 +278,7 @@ Partial Public Class FrmMain
             End If
 
         Catch ex As Exception
-            Me.Text = "查询卡片充值记录：" & ex.Message.ToString
+            Me.Text = "查询卡片充值记录：" & ex.Message
         End Try
     End Sub
 
@@ -307,7 +304,7 @@ Partial Public Class FrmMain
 
             End If
             Dim strPara As New StringBuilder
-            strPara.Append("?icBh=" & TxtUserCardNumber.Text.ToString)
+            strPara.Append("?icBh=" & TxtUserCardNumber.Text)
             strPara.Append("&userid=" & Login.id)
             strPara.Append("&page=1")
             Dim strResults As String = HttpPost("/api/icCardWaterRecord/list", strPara.ToString)
@@ -319,7 +316,7 @@ Partial Public Class FrmMain
             Dim JsonSerilize As JObject = JObject.Parse(strResults)
             If JsonSerilize.SelectToken("result_code").ToString = "0" Then
                 Dim strData As String = JsonSerilize.SelectToken("data").ToString
-                Debug.Print("用水记录：" & strData.ToString)
+                Debug.Print("用水记录：" & strData)
                 Dim JList As JArray = GetList(strData)
                 Dim stMBh As String = JsonSerilize.SelectToken("devMBh").ToString
                 Dim IsAddSuccess As Boolean = UsedRecardAddValue(DGVCardUsedRecard, JList, stMBh)
@@ -335,7 +332,7 @@ Partial Public Class FrmMain
             End If
 
         Catch ex As Exception
-            Me.Text = "查询卡片用水记录：" & ex.Message.ToString
+            Me.Text = "查询卡片用水记录：" & ex.Message
         End Try
     End Sub
 
@@ -351,17 +348,12 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim strTest As String
-        strTest = M1Comm.GetICCardNumber()
+        M1Comm.GetICCardNumber()
 
 
-        ' Writes 20 × 8 = 160 zero hex characters over blocks 48 to 62, then resets the in-memory
-        ' user card.
-        M1Comm.WriteToUserCardInfo("00000000" & "00000000" & "00000000" & "00000000" & _
-                        "00000000" & "00000000" & "00000000" & "00000000" & _
-                        "00000000" & "00000000" & "00000000" & "00000000" & _
-                        "00000000" & "00000000" & "00000000" & "00000000" & _
-                        "00000000" & "00000000" & "00000000" & "00000000", 48, 62)
+        ' Writes the 160 zero hex characters of UserCardDelStr over blocks 48 to 62, then resets
+        ' the in-memory user card.
+        M1Comm.WriteToUserCardInfo(UserCardDelStr, CardBegin, 62)
         UserCardInitilize()
 
     End Sub
@@ -383,14 +375,13 @@ Partial Public Class FrmMain
         LblUserCardResult.Text = "正在读取卡片信息，不要移动卡片，请稍后。。。"
         MessageBox.Show("请将读卡器附近其余卡片取走，只留一张在读卡器上，然后点击确定按钮！")
         Dim strCardInfo As String
-        Dim CardIdFlag As Boolean = False
         ' The card number box is overwritten on every read, and the record queries depend on it.
         TxtUserCardNumber.Text = M1Comm.GetICCardNumber()
 
         If TxtUserCardNumber.Text = "" Then
             MessageBox.Show("未能获取卡片编号，请重试！")
         Else
-            strCardInfo = M1Comm.ReadUserCardInfo(48, 62)
+            strCardInfo = M1Comm.ReadUserCardInfo(CardBegin, 62)
 
             Debug.Print("卡片信息：" & strCardInfo & "长度：" & strCardInfo.Length.ToString)
             ' Blank means exactly 16 × 8 = 128 zero characters; a read of any other length or
@@ -421,7 +412,7 @@ Partial Public Class FrmMain
                         ' Cards other than 普通卡 are updated from the server before the year is
                         ' stamped and the card rewritten.
                         If Not TxtUserCardStyle.Text = "普通卡" Then
-                            CardInfoUpdate(TxtUserCardNumber.Text.ToString)
+                            CardInfoUpdate(TxtUserCardNumber.Text)
 
                         End If
                         ' Stamps the current calendar year into the record written back below.
@@ -433,7 +424,7 @@ Partial Public Class FrmMain
                         ' Same retry pattern as the settlement write, but declining leaves the
                         ' loop with no further message.
                         Do
-                            If M1Comm.WriteToUserCardInfo(GetUserCardString(UserCard), 48, 62) = True Then
+                            If M1Comm.WriteToUserCardInfo(GetUserCardString(UserCard), CardBegin, 62) = True Then
                                 LblAddNewCardOperateResult.Text = "用户卡刷新成功！"
                                 IsSuccess = True
                             Else

@@ -250,7 +250,7 @@ Partial Public Class FrmMain
         inputParams.Append("&icPersonId=" & DgvAllWaterUser.Rows(DgvAllWaterUser.CurrentCell.RowIndex).Cells(0).Value.ToString)
         Dim Result As String = HttpPost("/api/icCard/list", inputParams.ToString)
         ' This prints before the empty check, so a lost connection logs an empty line.
-        Debug.Print("卡片列表：" & Result.ToString)
+        Debug.Print("卡片列表：" & Result)
         If Result = "" Then
             MessageBox.Show("用户列表右键查看卡片按钮:未能连接服务器，请联系管理员！")
             Exit Sub
@@ -450,7 +450,7 @@ Partial Public Class FrmMain
         ' The pump number is doubled before encoding. For example, "3" gives 6 and "1.5" gives 3.
         ' Val reads only a leading number, so non-numeric text gives 0. The result is encoded with
         ' width 4, not the 8 used by the price and ladder fields.
-        SetCard.Pump = DecToHex(CStr(Val(CmbPump.Text) * CDbl((2).ToString())), 4, 100)
+        SetCard.Pump = DecToHex(Val(CmbPump.Text) * 2, 4, 100)
     End Sub
 
     Private Sub CmbTime_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CmbTime.SelectedIndexChanged
@@ -461,7 +461,6 @@ Partial Public Class FrmMain
 
 #Region "功能区"
     Private Sub BtnClearUserCard_Click(sender As Object, e As EventArgs) Handles BtnClearUserCard.Click
-        Dim yesOrNo As String
         ' Only balance, usage and status fields are reset here. Any other UserCard fields are
         ' written back to the card as they stand.
         With UserCard
@@ -476,17 +475,16 @@ Partial Public Class FrmMain
             .Status = "AAAA"
         End With
         ' The write below goes ahead whatever GetICCardNumber returns.
-        yesOrNo = M1Comm.GetICCardNumber()
+        M1Comm.GetICCardNumber()
         '将生成的用户卡信息字符串写入卡片
-        M1Comm.WriteToUserCardInfo(GetUserCardString(UserCard), 48, 62)
+        M1Comm.WriteToUserCardInfo(GetUserCardString(UserCard), CardBegin, 62)
     End Sub
 
     Private Sub BtnClearSetCard_Click(sender As Object, e As EventArgs) Handles BtnClearSetCard.Click
-        Dim yesOrNo As String
-        yesOrNo = M1Comm.GetICCardNumber()
+        M1Comm.GetICCardNumber()
         ' The card is overwritten with an all-zero block before SetCardInitilize runs. No result
         ' is checked between the two calls.
-        M1Comm.WriteToSetCardInfo("0000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000", 48, 61)
+        M1Comm.WriteToSetCardInfo(SetCardDelStr, CardBegin, 61)
         SetCardInitilize()
     End Sub
 

@@ -20,15 +20,14 @@ Partial Public Class FrmMain
             Return
         End If
         If MsgBox("是否是新卡？（新卡片点击‘是’按钮，结算卡点击‘否’按钮）", MsgBoxStyle.YesNo, "操作提示") = MsgBoxResult.Yes Then
-            Dim IsNewCard As Boolean = False
             icbh = M1Comm.GetICCardNumber()
-            Dim userCardPassword As String = M1Comm.ReadKey("FFFFFFFFFFFF")
+            Dim userCardPassword As String = M1Comm.ReadKey(OldKey)
             ' An empty result from ReadKey means the card did not open with that key. A card that
             ' opens with the first key is rekeyed to the second one before initialisation;
             ' otherwise it is read again with the second key, and a card that opens with neither
             ' ends the reissue.
             If userCardPassword <> "" Then
-                If Not M1Comm.WriteNewKey("FFFFFFFFFFFF", SecretKey, userCardPassword) Then
+                If Not M1Comm.WriteNewKey(OldKey, SecretKey, userCardPassword) Then
                     MessageBox.Show("卡片密码修改失败！")
                     Return
                 End If
@@ -106,10 +105,9 @@ Partial Public Class FrmMain
             End If
             Dim writeSuccess As Boolean = False
             Do
-                Dim WriteUserCardInfoSuccess As Boolean = False
                 ' This loop ends when the write succeeds or the operator declines another try; each
                 ' retry waits 500 ms.
-                If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), 48, 62) Then
+                If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), CardBegin, 62) Then
                     writeSuccess = True
                 Else
                     If MsgBox("写卡未成功，是否重新写卡？", MsgBoxStyle.YesNo, "操作提示") <> MsgBoxResult.Yes Then Return
@@ -145,7 +143,6 @@ Partial Public Class FrmMain
             ' This is the settlement-card path. It takes type, user, terminal and land from BuKa
             ' instead of the grid row, and it changes only UserCard.Style before rewriting, so the
             ' other card fields stay as already loaded.
-            Dim isUploaded As Boolean = False
             icbh = M1Comm.GetICCardNumber()
             TxtUserCardNumber.Text = icbh
             Dim parameter As New StringBuilder
@@ -171,8 +168,7 @@ Partial Public Class FrmMain
             UserCard.Style = DecToHex(BuKa.Type, 4, 1)
             Dim writeSuccess As Boolean = False
             Do
-                Dim WriteUserCardInfoSuccess As Boolean = False
-                If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), 48, 62) Then
+                If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), CardBegin, 62) Then
                     writeSuccess = True
                 Else
                     If MsgBox("更改卡片类型：写卡未成功，是否重新写卡？", MsgBoxStyle.YesNo, "操作提示") <> MsgBoxResult.Yes Then Return
@@ -243,7 +239,7 @@ Partial Public Class FrmMain
             Dim json As JObject = JObject.Parse(respone)
             If json.SelectToken("result_code").ToString = "0" Then
                 Dim paraentData As String = json.SelectToken("data").ToString()
-                Debug.Print("充值记录：" & paraentData.ToString)
+                Debug.Print("充值记录：" & paraentData)
                 Dim list As JArray = HttpComm.GetList(paraentData)
                 ' devMBh is read from the top level of the reply, not from data, and is passed to
                 ' the grid filler with the list.
@@ -260,7 +256,7 @@ Partial Public Class FrmMain
         Catch ex As Exception
             ' Errors, including a missing grid selection, are shown in the window title rather
             ' than in a dialog.
-            Me.Text = "查询卡片充值记录：" & ex.Message.ToString
+            Me.Text = "查询卡片充值记录：" & ex.Message
         End Try
     End Sub
 
@@ -294,7 +290,7 @@ Partial Public Class FrmMain
             Dim json As JObject = JObject.Parse(respone)
             If json.SelectToken("result_code").ToString = "0" Then
                 Dim paraentData As String = json.SelectToken("data").ToString()
-                Debug.Print("异常卡片报警记录：" & paraentData.ToString)
+                Debug.Print("异常卡片报警记录：" & paraentData)
                 Dim list As JArray = HttpComm.GetList(paraentData)
                 If AlarmRecardAddValue(DGVAlarmRechard, list) Then
 
@@ -306,7 +302,7 @@ Partial Public Class FrmMain
                 Return
             End If
         Catch ex As Exception
-            Me.Text = "异常卡片报警记录：" & ex.Message.ToString
+            Me.Text = "异常卡片报警记录：" & ex.Message
             Return
         End Try
     End Sub
@@ -348,7 +344,7 @@ Partial Public Class FrmMain
             Dim json As JObject = JObject.Parse(respone)
             If json.SelectToken("result_code").ToString = "0" Then
                 Dim paraentData As String = json.SelectToken("data").ToString()
-                Debug.Print("使用记录：" & paraentData.ToString)
+                Debug.Print("使用记录：" & paraentData)
                 Dim list As JArray = HttpComm.GetList(paraentData)
                 Dim devMBh As String = json.SelectToken("devMBh").ToString
                 If UsedRecardAddValue(DGVCardUsedRecard, list, devMBh) Then
@@ -361,7 +357,7 @@ Partial Public Class FrmMain
                 Return
             End If
         Catch ex As Exception
-            Me.Text = "卡片使用记录：" & ex.Message.ToString
+            Me.Text = "卡片使用记录：" & ex.Message
             Return
         End Try
     End Sub
@@ -383,7 +379,6 @@ Partial Public Class FrmMain
         ' Lines are scanned from the end of the file backwards, so the hit kept is the matching
         ' line nearest the end.
         For i As Integer = 0 To listArray.Count - 1
-            fields = New String(19) {}
             fields = Split(listArray(listArray.Count - 1 - i), ",")
             ' Only lines with exactly 20 comma-separated fields are considered. Field 3 holds the
             ' card number with "0000" in front, so an 8-character number is compared as 12
@@ -398,12 +393,12 @@ Partial Public Class FrmMain
         If bfind Then
             ' Field 4 is shown as the pump-off time and field 11 as the card balance.
             LblCheck.Text = "发现数据记录：关泵时间：" & fields(4) & "；卡内余额：" & fields(11)
-            Dim result As String = MsgBox("发现数据记录：关泵时间：" & fields(4) & "；卡内余额：" & fields(11) & vbNewLine & "按照查到的数据记录补卡请点击'是'按钮，按照平台记录补卡请点击'否'按钮，取消补卡操作请点击'取消'按钮！", MsgBoxStyle.YesNoCancel, "操作提示")
+            Dim result As MsgBoxResult = MsgBox("发现数据记录：关泵时间：" & fields(4) & "；卡内余额：" & fields(11) & vbNewLine & "按照查到的数据记录补卡请点击'是'按钮，按照平台记录补卡请点击'否'按钮，取消补卡操作请点击'取消'按钮！", MsgBoxStyle.YesNoCancel, "操作提示")
             Select Case result
                 Case Is = MsgBoxResult.Yes
                     ' "Yes" copies the balance found in the file into the balance box used for the
                     ' reissue. "No" leaves the balance taken from the platform in place.
-                    TxtUserCardOverage.Text = fields(11).ToString
+                    TxtUserCardOverage.Text = fields(11)
                     BtnBuKa.Visible = True
                     BtnBuKa.Enabled = True
                     LblMbh.Visible = True

@@ -8,8 +8,6 @@ Partial Public Class FrmMain
 
     Private Sub BtnCreatNewSetCard_Click(sender As Object, e As EventArgs) Handles BtnCreatNewSetCard.Click
         Dim cardNumber As String
-        Dim V_blankNumber As String
-
 
         LblSettingCardOperateResult.Text = "正在开卡，不要移动卡片，请稍后。。。"
 
@@ -53,14 +51,14 @@ Partial Public Class FrmMain
                 End If
             Next
             If waterSplit.Count >= 8 Then
-                ModDefinition.Login.wjt1 = waterSplit(0).ToString()
-                ModDefinition.Login.wjt2 = waterSplit(1).ToString()
-                ModDefinition.Login.wjt3 = waterSplit(2).ToString()
-                ModDefinition.Login.wjt4 = waterSplit(3).ToString()
-                ModDefinition.Login.wdj1 = waterSplit(4).ToString()
-                ModDefinition.Login.wdj2 = waterSplit(5).ToString()
-                ModDefinition.Login.wdj3 = waterSplit(6).ToString()
-                ModDefinition.Login.wdj4 = waterSplit(7).ToString()
+                ModDefinition.Login.wjt1 = waterSplit(0)
+                ModDefinition.Login.wjt2 = waterSplit(1)
+                ModDefinition.Login.wjt3 = waterSplit(2)
+                ModDefinition.Login.wjt4 = waterSplit(3)
+                ModDefinition.Login.wdj1 = waterSplit(4)
+                ModDefinition.Login.wdj2 = waterSplit(5)
+                ModDefinition.Login.wdj3 = waterSplit(6)
+                ModDefinition.Login.wdj4 = waterSplit(7)
             Else
                 ModDefinition.Login.wjt1 = "0"
                 ModDefinition.Login.wjt2 = "0"
@@ -73,14 +71,14 @@ Partial Public Class FrmMain
                 MessageBox.Show("设置卡开卡：该村庄未设置阶梯水价！")
             End If
             If eletricitySplit.Count >= 8 Then
-                ModDefinition.Login.ejt1 = eletricitySplit(0).ToString()
-                ModDefinition.Login.ejt2 = eletricitySplit(1).ToString()
-                ModDefinition.Login.ejt3 = eletricitySplit(2).ToString()
-                ModDefinition.Login.ejt4 = eletricitySplit(3).ToString()
-                ModDefinition.Login.edj1 = eletricitySplit(4).ToString()
-                ModDefinition.Login.edj2 = eletricitySplit(5).ToString()
-                ModDefinition.Login.edj3 = eletricitySplit(6).ToString()
-                ModDefinition.Login.edj4 = eletricitySplit(7).ToString()
+                ModDefinition.Login.ejt1 = eletricitySplit(0)
+                ModDefinition.Login.ejt2 = eletricitySplit(1)
+                ModDefinition.Login.ejt3 = eletricitySplit(2)
+                ModDefinition.Login.ejt4 = eletricitySplit(3)
+                ModDefinition.Login.edj1 = eletricitySplit(4)
+                ModDefinition.Login.edj2 = eletricitySplit(5)
+                ModDefinition.Login.edj3 = eletricitySplit(6)
+                ModDefinition.Login.edj4 = eletricitySplit(7)
             Else
                 ModDefinition.Login.ejt1 = "0"
                 ModDefinition.Login.ejt2 = "0"
@@ -103,7 +101,7 @@ Partial Public Class FrmMain
             Return
         End If
         SetCardInitilize()
-        ModDefinition.SetCard.Pump = DecToHex((Val(CmbPump.Text) * 2.ToString), 4, 100)
+        ModDefinition.SetCard.Pump = DecToHex(Val(CmbPump.Text) * 2, 4, 100)
         ModDefinition.SetCard.Time = DecToHex(CmbTime.Text, 4, 100)
         ModDefinition.SetCard.Count = DecToHex(CmbUpperCount.Text, 4, 100)
         ModDefinition.SetCard.VolLower = DecToHex(TxtVolLower.Text, 4, 100)
@@ -113,13 +111,12 @@ Partial Public Class FrmMain
 
         ShowSetCard(ModDefinition.SetCard)
 
-        Dim V_errorType As Boolean = False '是否发生错误
 
 
         cardNumber = M1Comm.GetICCardNumber    '获取卡号
-        Dim cardKey As String = M1Comm.ReadKey("FFFFFFFFFFFF")
+        Dim cardKey As String = M1Comm.ReadKey(OldKey)
         If cardKey <> "" Then
-            If M1Comm.WriteNewKey("FFFFFFFFFFFF", SecretKey, cardKey) = True Then
+            If M1Comm.WriteNewKey(OldKey, SecretKey, cardKey) = True Then
                 '写入密码成功
             Else
                 MessageBox.Show("卡片密码修改失败！")
@@ -143,16 +140,14 @@ Partial Public Class FrmMain
 
             Return
         End If
-        Dim V_readCardInfo As Boolean = False  '判断设置卡是否已经存在
         Dim settingCard As String
-        settingCard = M1Comm.ReadSetCardInfo(48, 61)
+        settingCard = M1Comm.ReadSetCardInfo(CardBegin, 61)
 
         If Mid(settingCard, 1, 8) <> "00000000" Then      '读卡，如果卡中有数据，则不能发卡
             MessageBox.Show("非空白卡片,不能操作！")        '提示不能发卡
             Return  '退出，不再发卡
         Else
-            Dim V_WriteNewCard As Boolean = False  '写卡是否成功 默认不成功
-            If M1Comm.WriteToSetCardInfo(GetSetCardString(ModDefinition.SetCard), 48, 61) = True Then
+            If M1Comm.WriteToSetCardInfo(GetSetCardString(ModDefinition.SetCard), CardBegin, 61) = True Then
                 LblSettingCardOperateResult.Text = "设置卡开卡成功！"
 
             Else
@@ -167,7 +162,6 @@ Partial Public Class FrmMain
     Private Sub BtnGetSetCardInfo_Click(sender As Object, e As EventArgs) Handles BtnGetSetCardInfo.Click
         LblSettingCardOperateResult.Text = "正在读取设置卡信息，请稍后。。。!"
         MessageBox.Show("请将读卡器附近其余卡片取走，只留一张在读卡器上，然后点击确定按钮！")
-        Dim V_errorType As Boolean = False  '是否错误判断
         Dim setCardInfo As String
         TxtSetCardNumber.Text = M1Comm.GetICCardNumber  '获取卡号
         If TxtSetCardNumber.Text = "" Then
@@ -175,10 +169,10 @@ Partial Public Class FrmMain
 
             Return
         End If
-        setCardInfo = M1Comm.ReadSetCardInfo(48, 61)
+        setCardInfo = M1Comm.ReadSetCardInfo(CardBegin, 61)
         Delay(500)
         Debug.Print("设置卡信息：" + setCardInfo + "长度：" + setCardInfo.Length().ToString())
-        If setCardInfo = "0000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000" Then
+        If setCardInfo = SetCardDelStr Then
             MessageBox.Show("空白卡片，可用于开卡")
         Else
             If Mid(setCardInfo, 9, 4) <> "0300" Then        '卡段1 4字节
@@ -205,7 +199,6 @@ Partial Public Class FrmMain
 
     Private Sub BtnSettingCardChange_Click(sender As Object, e As EventArgs) Handles BtnSetCardChange.Click
         LblSettingCardOperateResult.Text = "正在修改，不要移动卡片，请稍后。。。"
-        Dim V_errorType As Boolean = False  '错误判断
         '收集数据
         TxtSetCardNumber.Text = M1Comm.GetICCardNumber            '获取卡号
         If TxtSetCardNumber.Text <> "" Then
@@ -214,7 +207,7 @@ Partial Public Class FrmMain
             LblSettingCardOperateResult.Text = "获取卡号失败，将重新获取，请确定卡片放置正确！"
             Return
         End If
-        ModDefinition.SetCard.Pump = DecToHex((Val(CmbPump.Text) * 2.ToString), 4, 100)
+        ModDefinition.SetCard.Pump = DecToHex(Val(CmbPump.Text) * 2, 4, 100)
         ModDefinition.SetCard.Time = DecToHex(CmbTime.Text, 4, 100)
         ModDefinition.SetCard.Count = DecToHex(CmbUpperCount.Text, 4, 100)
         ModDefinition.SetCard.VolLower = DecToHex(TxtVolLower.Text, 4, 100)
@@ -226,8 +219,7 @@ Partial Public Class FrmMain
         End If
         ModDefinition.SetCard.DianBiaoXiShu = DecToHex((Math.Round(CDbl(TxtLineLength.Text) * CDbl(TxtDanWeiXiShu.Text) * 0.00001 + 1, 3)).ToString(), 4, 1000)
 
-        Dim V_WriteNewCard As Boolean = False  '写卡是否成功 默认不成功
-        If M1Comm.WriteToSetCardInfo(GetSetCardString(ModDefinition.SetCard), 48, 61) = True Then
+        If M1Comm.WriteToSetCardInfo(GetSetCardString(ModDefinition.SetCard), CardBegin, 61) = True Then
             LblSettingCardOperateResult.Text = "修改成功！"
 
         Else
@@ -239,7 +231,6 @@ Partial Public Class FrmMain
 
     Private Sub TimerCardReaderConnection_Tick(sender As Object, e As EventArgs) Handles TimerCardReaderConnection.Tick
         TimerCardReaderConnection.Stop()
-        Dim V_reconnection As Boolean
         If IsConnection = True Then '如果已经连接
             LblCommStaues.Text = "读卡器已连接！"
 
@@ -248,7 +239,6 @@ Partial Public Class FrmMain
                 btnCardOperate.Enabled = True
             End If
         Else    '如果未连接
-            V_reconnection = False
             IsConnection = M1Comm.GetConnectionWithCardReader()
             LblCommStaues.Text = "读卡器未连接！"
 

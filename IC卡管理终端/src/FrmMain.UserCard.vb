@@ -71,10 +71,10 @@ Partial Public Class FrmMain
             Dim strIC As New StringBuilder
             strIC.Append("?areaId=" & Login.village)
             strIC.Append("&userid=" & Login.id)
-            strIC.Append("&icMBh=" & TxtDevMbh.Text.ToString)
+            strIC.Append("&icMBh=" & TxtDevMbh.Text)
             Debug.Print(strIC.ToString)
             Dim bg As String = HttpComm.HttpPost("/api/icCard/list", strIC.ToString)
-            Debug.Print("卡片列表：" & bg.ToString)
+            Debug.Print("卡片列表：" & bg)
 
             If bg = "" Then
                 MessageBox.Show("卡片列表：未能连接服务器，请联系管理员！")
@@ -146,12 +146,11 @@ Partial Public Class FrmMain
         End If
         UserCard.Land = ModFunction.DecToHex(TxtCardLand.Text, 8, 10 ^ 2)
 
-        Dim isRight As Boolean = False  '此变量用于标识数据传输到服务器，是否传输成功
         Dim CardNumber As String = M1Comm.GetICCardNumber() '读取卡号
-        Dim ICCardKey As String = M1Comm.ReadKey("FFFFFFFFFFFF")  '读取加密码
+        Dim ICCardKey As String = M1Comm.ReadKey(OldKey)  '读取加密码
         '将密码修改为自己写入的密码
         If ICCardKey <> "" Then
-            If M1Comm.WriteNewKey("FFFFFFFFFFFF", SecretKey, ICCardKey) = True Then
+            If M1Comm.WriteNewKey(OldKey, SecretKey, ICCardKey) = True Then
 
             Else
                 MessageBox.Show("卡片密码修改失败！")
@@ -174,15 +173,14 @@ Partial Public Class FrmMain
         '卡片类型 普通卡和高级卡，普通卡是 0001   高级卡是 0002
         Select Case CmbUserCardStyle.Text
             Case "普通卡"
-                UserCard.Style = ModFunction.DecToHex(1.ToString, 4, 1)
+                UserCard.Style = ModFunction.DecToHex(1, 4, 1)
             Case "高级卡"
-                UserCard.Style = ModFunction.DecToHex(2.ToString, 4, 1)
+                UserCard.Style = ModFunction.DecToHex(2, 4, 1)
         End Select
 
         '用户名ID
         Dim UserId As String = ""
         Dim WellNum As String = ""
-        Dim TermMbh As String = ""
 
         '设备编号  传送的值是设备编号
         For i As Integer = 0 To DgvAllTerminal.Rows.Count - 1
@@ -203,8 +201,7 @@ Partial Public Class FrmMain
 
         Next
 
-        Dim Isok As Boolean = False
-        Dim OperateResult As String = M1Comm.ReadUserCardInfo(48, 62)
+        Dim OperateResult As String = M1Comm.ReadUserCardInfo(CardBegin, 62)
         If Mid(OperateResult, 1, 8) <> "00000000" Then
             MessageBox.Show("非空白卡片,不能操作！")
             Exit Sub
@@ -235,7 +232,7 @@ Partial Public Class FrmMain
             Dim middleResult As Boolean = False
             Do
                 middleResult = False
-                If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), 48, 62) = True Then
+                If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), CardBegin, 62) = True Then
                     LblAddNewCardOperateResult.Text = "开卡成功！"
                     middleResult = True
                 Else
@@ -291,8 +288,7 @@ Partial Public Class FrmMain
         Dim jsonObj As JObject = JObject.Parse(bg)
         If jsonObj.SelectToken("result_code").ToString = "0" Then
 
-            Dim Isok As Boolean = False
-            If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(recharged), 48, 62) = True Then
+            If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(recharged), CardBegin, 62) = True Then
                 UserCard = recharged
                 GBRecharge.Visible = False
                 BtnCardRecharge.Enabled = True
@@ -316,7 +312,6 @@ Partial Public Class FrmMain
     Private Sub BtnReadCardInformation_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnReadCardInformation.Click
         LblUserCardResult.Text = "正在读取卡片信息，不要移动卡片，请稍后。。。"
         MessageBox.Show("请将读卡器附近其余卡片取走，只留一张在读卡器上，然后点击确定按钮！")
-        Dim BoolIsRight As Boolean = False
         Dim StrReadCardInfo As String
         TxtUserCardNumber.Text = M1Comm.GetICCardNumber()
         If TxtUserCardNumber.Text = "" Then
@@ -324,7 +319,7 @@ Partial Public Class FrmMain
             Exit Sub
         End If
 
-        StrReadCardInfo = M1Comm.ReadUserCardInfo(48, 62)
+        StrReadCardInfo = M1Comm.ReadUserCardInfo(CardBegin, 62)
         Debug.Print("卡片信息：" & StrReadCardInfo & "长度：" & StrReadCardInfo.Length.ToString)
         If StrReadCardInfo = "00000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000" Then
             MessageBox.Show("空白卡片,不能操作！")
@@ -362,7 +357,7 @@ Partial Public Class FrmMain
 
             '若是第一次制卡，读取卡片之后，将卡片时间以下的数据，更新到数据库
             If TxtUserCardStyle.Text <> "普通卡" Then
-                CardInfoUpdate(TxtUserCardNumber.Text.ToString)
+                CardInfoUpdate(TxtUserCardNumber.Text)
             End If
 
             '刷新IC卡时，只能再当年当日第一次刷卡的时候执行
@@ -405,8 +400,7 @@ Partial Public Class FrmMain
                       MsgBoxStyle.OkCancel, "注销提示") = MsgBoxResult.Cancel Then
             Exit Sub
         End If
-        Dim isOk As Boolean = False
-        If M1Comm.WriteToUserCardInfo("0000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000", 48, 62) = True Then
+        If M1Comm.WriteToUserCardInfo(UserCardDelStr, CardBegin, 62) = True Then
             LblUserCardResult.Text = "卡片数据清除成功！"
         Else
             LblUserCardResult.Text = "IC卡写入未成功，请重新注销!"
@@ -421,7 +415,7 @@ Partial Public Class FrmMain
         Debug.Print("注销卡片：" & bg)
         If bg = "" Then
             MessageBox.Show("卡片注销：未能连接服务器，请联系管理员！")
-            If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), 48, 62) = True Then
+            If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), CardBegin, 62) = True Then
                 LblUserCardResult.Text = "注销失败！请重新注销卡片！"
             End If
             Exit Sub
@@ -433,9 +427,8 @@ Partial Public Class FrmMain
             BtnCardLogout.Enabled = False
         Else
             MessageBox.Show("卡片注销:" & jsonObj.SelectToken("msg").ToString)
-            Isok = False
 
-            If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), 48, 62) = True Then
+            If M1Comm.WriteToUserCardInfo(ModFunction.GetUserCardString(UserCard), CardBegin, 62) = True Then
                 LblUserCardResult.Text = "注销失败！请重新注销卡片！"
             Else
                 Exit Sub

@@ -402,7 +402,7 @@ Public Class M1Comm
         Dim s As List(Of String) = New List(Of String)
 
         Debug.Print(CStr(Info.Length))
-        Debug.Print(CStr("0000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000".Length))
+        Debug.Print(CStr(UserCardDelStr.Length))
         Dim hxm As String
         hxm = SecretKey
         If (Len(hxm) = 12) Then

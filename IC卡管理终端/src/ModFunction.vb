@@ -86,7 +86,7 @@ Module ModFunction
         Str += Info.DianYaUpper
         Str += Info.DianBiaoXiShu
         Str += Info.Hold3
-        Debug.Print("设置卡：" + Str.ToString)
+        Debug.Print("设置卡：" + Str)
         Return Str
     End Function
 
@@ -543,7 +543,7 @@ Module ModFunction
             DGV.Rows.Add()
         End While
         For u As Integer = 0 To data.Count - 1
-            DGV.Rows(u).Cells(0).Value = mbh.ToString
+            DGV.Rows(u).Cells(0).Value = mbh
             ' Type codes other than 10, 11, 12 and 14 leave the type cell blank.
             If data(u).SelectToken("type").ToString = "10" Then
                 DGV.Rows(u).Cells(1).Value = "充值"
@@ -582,7 +582,7 @@ Module ModFunction
             DGV.Rows.Add()
         End While
         For u As Integer = 0 To data.Count - 1
-            DGV.Rows(u).Cells(0).Value = mbh.ToString
+            DGV.Rows(u).Cells(0).Value = mbh
             DGV.Rows(u).Cells(1).Value = data(u).SelectToken("devBh").ToString
             DGV.Rows(u).Cells(2).Value = data(u).SelectToken("devRegion").ToString
             DGV.Rows(u).Cells(3).Value = data(u).SelectToken("icOpenTime").ToString

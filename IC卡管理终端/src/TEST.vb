@@ -4,10 +4,10 @@ Public Class TEST
         ' operator gets no message.
         If M1Comm.GetConnectionWithCardReader() = False Then Exit Sub '检测读卡器连接
         '参数初始化
-        Dim s As String, strtext As String
+        Dim strtext As String
         '读卡器连接第二消息
         Delay(500)
-        s = M1Comm.GetICCardNumber()
+        M1Comm.GetICCardNumber()
         Delay(500)
         ' The well number and amount go in as typed; nothing on this form checks them before
         ' DecToHex. The fixed prefix differs from Button2 and Button3 only in the 01/02/03 field,
@@ -21,10 +21,10 @@ Public Class TEST
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         If M1Comm.GetConnectionWithCardReader() = False Then Exit Sub '检测读卡器连接
         '参数初始化
-        Dim s As String, strtext As String
+        Dim strtext As String
         '读卡器连接第二消息
         Delay(500)
-        s = M1Comm.GetICCardNumber()
+        M1Comm.GetICCardNumber()
         Delay(500)
         strtext = "053455AA01000200D007715A8B022F00AAAA0000" & DecToHex(TxtWell.Text, 8, 1) & "E307000000000000" & DecToHex(MONEY.Text, 8, 100) & "00000000000000000000000000000000000000000000000000000000"
         M1Comm.WriteToUserCardInfo(strtext, CardBegin, 61)
@@ -33,10 +33,10 @@ Public Class TEST
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         If M1Comm.GetConnectionWithCardReader() = False Then Exit Sub '检测读卡器连接
         '参数初始化
-        Dim s As String, strtext As String
+        Dim strtext As String
         '读卡器连接第二消息
         Delay(500)
-        s = M1Comm.GetICCardNumber()
+        M1Comm.GetICCardNumber()
         Delay(500)
         strtext = "053455AA01000300D007715A8B022F00AAAA0000" & DecToHex(TxtWell.Text, 8, 1) & "E307000000000000" & DecToHex(MONEY.Text, 8, 100) & "00000000000000000000000000000000000000000000000000000000"
         M1Comm.WriteToUserCardInfo(strtext, CardBegin, 61)
@@ -46,10 +46,10 @@ Public Class TEST
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         If M1Comm.GetConnectionWithCardReader() = False Then Exit Sub '检测读卡器连接
         '参数初始化
-        Dim s As String, strtext As String
+        Dim strtext As String
         '读卡器连接第二消息
         Delay(500)
-        s = M1Comm.GetICCardNumber()
+        M1Comm.GetICCardNumber()
         Delay(500)
         ' The prefix differs from the other three buttons in more than the type field. No amount
         ' is written: the tail after the well number is fixed.
