@@ -1,7 +1,7 @@
 using NUnit.Framework;
 using CpuComm;
 
-// CardRead's hex conversions (J33).
+// CardRead's hex conversions.
 public class CardReadTests
 {
     [Test]

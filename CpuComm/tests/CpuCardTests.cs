@@ -4,7 +4,7 @@ using System.Runtime.InteropServices;
 using NUnit.Framework;
 using CpuComm;
 
-// J33: CardRead's external authentication and commands, on the reader stand-in with a new blank
+// CardRead's external authentication and commands, on the reader stand-in with a new blank
 // card (an empty file named by HFRDAPI_CARD) whose external-authentication key is HFRDAPI_EXTKEY.
 public class CpuCardTests
 {

@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports Newtonsoft.Json.Linq
 
-' The card jobs of the main window (J14–J19, J23–J27, J29), run as the operator runs them against
+' The card jobs of the main window, run as the operator runs them against
 ' the reader stand-in: every card is the file Fixture.CardFile, checked after each job.
 Public Class CardTests
 
@@ -26,7 +26,7 @@ Public Class CardTests
         Return f
     End Function
 
-    ' 用户开卡 (J14), on a new blank card unless told: well 2 (terminal 100002), 3.5 mu; the boxes shown.
+    ' 用户开卡, on a new blank card unless told: well 2 (terminal 100002), 3.5 mu; the boxes shown.
     Private Shared Function Open(number As String, Optional style As String = "普通卡", Optional blank As Boolean = True) As List(Of String)
         Dim f = M()
         If blank Then File.WriteAllBytes(Fixture.CardFile, {})
@@ -39,13 +39,13 @@ Public Class CardTests
         Return Click(f, "BtnCreadNewUserCard")
     End Function
 
-    ' 用户卡管理, then 读取 (J15): the message boxes shown.
+    ' 用户卡管理, then 读取: the message boxes shown.
     Private Shared Function ReadCard() As List(Of String)
         Click(M, "btnCardOperate")
         Return Click(M, "BtnReadCardInformation")
     End Function
 
-    ' The card numbered number chosen in the card list (J10), then 补卡 with the answers given.
+    ' The card numbered number chosen in the card list, then 补卡 with the answers given.
     Private Shared Function Reissue(number As String, ParamArray answers() As DialogResult) As List(Of String)
         Type(M, "TxtDevMbh", number)
         Click(M, "BtnCheck")
@@ -246,7 +246,7 @@ Public Class CardTests
         Return String.Join(",", f)
     End Function
 
-    ' BtnOpen (J24) with the log file chosen in the file dialog: the dialog opens at the file (Mono
+    ' BtnOpen with the log file chosen in the file dialog: the dialog opens at the file (Mono
     ' lists its folder, kept free of images: thumbnailing them can deadlock Mono's dialog), its
     ' path is typed in and 打开 clicked.
     Private Shared Function Search(log As String, ParamArray answers() As DialogResult) As List(Of String)
@@ -272,7 +272,7 @@ Public Class CardTests
         End Try
     End Function
 
-    ' A card opened and read, then 补卡 with its final data to be checked (J23): the UID the log
+    ' A card opened and read, then 补卡 with its final data to be checked: the UID the log
     ' search looks for.
     Private Shared Function CardToCheck() As String
         Dim n = Unique()
@@ -302,7 +302,7 @@ Public Class CardTests
         Assert.AreEqual(missing, Search(LogLine(id, "2024-05-01 08:00", "1") & vbLf & LogLine(id, "2024-05-02 08:00", "2") & vbLf))
     End Sub
 
-    ' 设置卡 page (J25) on a new blank card, 起泵 12.
+    ' 设置卡 page on a new blank card, 起泵 12.
     Private Shared Function OpenSetCard() As List(Of String)
         Dim f = M()
         Click(f, "BtnCreatSettingCard")

@@ -1,4 +1,4 @@
-' J1: the login window.
+' The login window.
 Public Class LoginTests
 
     Private Shared Function TryLogin(name As String, password As String) As List(Of String)
@@ -71,7 +71,7 @@ Public Class LoginTests
         End Try
     End Sub
 
-    ' J31: closing the login window or the main window ends the program: every window closes.
+    ' Closing the login window or the main window ends the program: every window closes.
     <Test>
     Public Sub ClosingEitherWindowEndsTheProgram()
         Dim m = Main()

@@ -1,6 +1,6 @@
 Imports Newtonsoft.Json.Linq
 
-' J2–J13, J20–J22, J28: the main window's user, list and record jobs.
+' The main window's user, list and record jobs.
 Public Class MainWindowTests
     Private Shared n As Integer
 

@@ -1,4 +1,4 @@
-' J30: 重新登录 starts the program again at the login window. Application.Restart would restart the
+' 重新登录 starts the program again at the login window. Application.Restart would restart the
 ' test runner itself, so here the program runs as its own process, driven with xdotool.
 Public Class ProcessTests
 

@@ -1,5 +1,5 @@
 ' The reader rules the card jobs rest on (M1Comm against the reader stand-in: block mapping, card
-' keys, no card, no reader) and the TEST form (J32).
+' keys, no card, no reader) and the TEST form.
 Public Class ReaderTests
 
     ' Every data block b of a card holding b in each byte, as hex.
